@@ -152,19 +152,6 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
 #Region " Select Methods "
 	''' <summary>
-	''' Checks that an ORDER BY clause holds only column names, brackets, commas and sort keywords.
-	''' </summary>
-	Private Shared Sub CheckOrderBy(strOrderBy As String)
-		' Nothing and the empty string pass this pattern, but "ORDER BY " with nothing after it
-		' fails when executed. Only letters, digits, underscore, brackets, whitespace, commas and
-		' dots are allowed. "[BufferCreated] DESC, BufferRFID" passes, while anything with quotes,
-		' semicolons, dashes or parentheses is rejected.
-		If Not Text.RegularExpressions.Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\s,\.]*$") Then
-			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-		End If
-	End Sub
-
-	''' <summary>
 	''' Returns the first record.
 	''' </summary>
 	Friend Overloads Shared Function GetDataRow() As clsDrhBuffer

@@ -24,7 +24,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Returns the hBuffer rows with the given BufferID as a typed table, sorted by strOrderBy.
     ''' </summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal guidBufferID As Guid) As clsDthBuffer
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, ByVal guidBufferID As Guid) As clsDthBuffer
 
         Dim tblBuffer As clsDthBuffer
         Try
@@ -476,7 +476,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Returns a whole DataSet, not a single row, so callers must check how many rows it holds; it
     ''' may be empty.
     ''' </summary>
-    Friend Shared Function GetRecord(ByVal guidBufferID As Guid) As clsDshBuffer
+    Friend Shared Overloads Function GetRecord(ByVal guidBufferID As Guid) As clsDshBuffer
 
         Dim dstBuffer As clsDshBuffer
         Try
@@ -515,7 +515,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Returns every row matching all parameters, not just one; with no parameters the whole table
     ''' is returned.
     ''' </summary>
-    Friend Shared Function GetRecord(ByVal ParamArray aspParams As SqlParameter()) As clsDshBuffer
+    Friend Shared Overloads Function GetRecord(ByVal ParamArray aspParams As SqlParameter()) As clsDshBuffer
 
         Dim dstBuffer As clsDshBuffer
         Try
@@ -568,7 +568,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Returns every row matching all parameters. String values use LIKE and all others use "=".
     ''' </summary>
-    Friend Shared Function GetRecordLike(ByVal ParamArray aspParams As SqlParameter()) As clsDshBuffer
+    Friend Shared Overloads Function GetRecordLike(ByVal ParamArray aspParams As SqlParameter()) As clsDshBuffer
 
         Dim dstBuffer As clsDshBuffer
         Try
@@ -628,7 +628,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Reads the whole of hBuffer over the caller's connection but keeps only its first row.
     ''' </summary>
-    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection) As clsDrhBuffer
+    Friend Shared Overloads Function GetDataRow(ByVal scConnection As SqlConnection) As clsDrhBuffer
 
         Dim drhBuffer As clsDrhBuffer = Nothing
         Try
@@ -671,7 +671,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Returns the first row whose columns equal all given parameters, or Nothing, using the
     ''' caller's connection.
     ''' </summary>
-    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter()) As clsDrhBuffer
+    Friend Shared Overloads Function GetDataRow(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter()) As clsDrhBuffer
 
         Dim drhBuffer As clsDrhBuffer = Nothing
         Try
@@ -729,7 +729,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Returns the first row matching all parameters, with LIKE for String values, or Nothing,
     ''' using the caller's connection.
     ''' </summary>
-    Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter()) As clsDrhBuffer
+    Friend Shared Overloads Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter()) As clsDrhBuffer
 
         Dim drhBuffer As clsDrhBuffer = Nothing
         Try

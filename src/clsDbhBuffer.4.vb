@@ -8,7 +8,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Returns the row whose BufferID matches, or Nothing when no row matches. BufferID is treated
     ''' as unique, so only the first filled row is read.
     ''' </summary>
-    Friend Shared Function GetDataRow( _
+    Friend Shared Overloads Function GetDataRow( _
                     ByVal scConnection As SqlClient.SqlConnection, _
                     ByVal guidBufferID As Guid) _
                     As clsDrhBuffer
@@ -65,7 +65,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Loads every row of hBuffer, unfiltered and in no guaranteed order.
     ''' </summary>
-    Friend Shared Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection) As clsDthBuffer
+    Friend Shared Overloads Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection) As clsDthBuffer
 
         ' Assigned only inside the Try. Any failure leaves through Throw, so Return is reached
         ' only after a successful Fill.
@@ -100,7 +100,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Same as the unfiltered load, but sorted by strOrderBy, which must pass CheckOrderBy.
     ''' </summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, _
                    ByVal scConnection As SqlClient.SqlConnection) As clsDthBuffer
 
         Dim dthData As clsDthBuffer
@@ -135,7 +135,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
     End Function
 
-    Friend Shared Function GetDataTable( _
+    Friend Shared Overloads Function GetDataTable( _
                     ByVal scConnection As SqlClient.SqlConnection, _
                     ByVal ParamArray aspParams() _
                                             As SqlClient.SqlParameter) _
@@ -200,7 +200,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Exact-match filter as in the parameter overload, with a validated ORDER BY appended after
     ''' the WHERE.
     ''' </summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, _
                     ByVal scConnection As SqlClient.SqlConnection, _
                     ByVal ParamArray aspParams() _
                                             As SqlClient.SqlParameter) _
@@ -258,7 +258,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
     End Function
 
-    Friend Shared Function GetDataTableLike( _
+    Friend Shared Overloads Function GetDataTableLike( _
                     ByVal scConnection As SqlClient.SqlConnection, _
                     ByVal ParamArray aspParams() _
                                             As SqlClient.SqlParameter) _
@@ -322,7 +322,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Pattern filter as in GetDataTableLike, with a validated ORDER BY appended after the WHERE.
     ''' </summary>
-    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataTableLikeSort(ByVal strOrderBy As String, _
                     ByVal scConnection As SqlClient.SqlConnection, _
                     ByVal ParamArray aspParams() _
                                             As SqlClient.SqlParameter) _
@@ -389,7 +389,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Returns a table holding the rows with this BufferID. When nothing matches, the table is
     ''' empty; it is never Nothing.
     ''' </summary>
-    Friend Shared Function GetDataTable( _
+    Friend Shared Overloads Function GetDataTable( _
                     ByVal scConnection As SqlClient.SqlConnection, _
                     ByVal guidBufferID As Guid) _
                     As clsDthBuffer
@@ -426,7 +426,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' ID filter as in the overload above, followed by the validated ORDER BY.
     ''' </summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, _
                     ByVal scConnection As SqlClient.SqlConnection, _
                     ByVal guidBufferID As Guid) _
                     As clsDthBuffer
@@ -816,26 +816,6 @@ Partial Friend NotInheritable Class clsDbhBuffer
         Return dshData
 
     End Function
-
-    ' Accepts only column names (optionally bracketed or qualified) with ASC/DESC, separated by commas.
-    Private Shared Sub CheckOrderBy(ByVal strOrderBy As String)
-
-        ' Accepts one or more comma-separated items. Each item is a word, optionally bracketed,
-        ' optionally qualified once with a dot, and optionally followed by ASC or DESC. Example:
-        ' "[hBuffer].[BufferCreated] DESC, BufferRFID" passes. A trailing comma, a semicolon,
-        ' parentheses, quotes or spaces inside a name all fail. A bare number such as "1 DESC"
-        ' also passes, because \w matches digits.
-        Const strPattern As String = _
-                "^\s*\[?\w+\]?(\.\[?\w+\]?)?(\s+(ASC|DESC))?(\s*,\s*\[?\w+\]?(\.\[?\w+\]?)?(\s+(ASC|DESC))?)*\s*$"
-
-        ' Nothing is turned into "" so the regex always receives a string. "" fails, because the
-        ' pattern needs at least one word character. IgnoreCase lets asc and desc pass in any
-        ' letter case.
-        If Not Regex.IsMatch(If(strOrderBy, ""), strPattern, RegexOptions.IgnoreCase) Then
-            Throw New ApplicationException("Invalid ORDER BY clause.")
-        End If
-
-    End Sub
 
 #End Region
 

@@ -85,7 +85,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Return the selected record in the table as a sorted DataTable using a SqlConnection and SqlTransaction.
     ''' </summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidBufferID As Guid) As clsDthBuffer
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidBufferID As Guid) As clsDthBuffer
         Try
 
             ' The ORDER BY text comes from strOrderBy unchanged and must name columns of this
@@ -401,7 +401,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Return selected record in the table as a DataSet using a SqlConnection and SqlTransaction.
     ''' </summary>
-    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidBufferID As Guid) As clsDshBuffer
+    Friend Shared Overloads Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidBufferID As Guid) As clsDshBuffer
         ' No match still returns the dataset, with no rows, never Nothing.
         Try
 
@@ -432,7 +432,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Return selected record in the table as a DataSet using a SqlConnection and SqlTransaction.
     ''' </summary>
-    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDshBuffer
+    Friend Shared Overloads Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDshBuffer
         Try
 
             Dim strSQL As String
@@ -473,7 +473,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' <summary>
     ''' Return selected record in the table as a DataSet using a SqlConnection and SqlTransaction.
     ''' </summary>
-    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDshBuffer
+    Friend Shared Overloads Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDshBuffer
         Try
 
             Dim strSQL As String

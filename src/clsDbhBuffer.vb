@@ -370,7 +370,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
   ''' Overwrites every column of the row. A Nothing for blnBufferIsSent or dtBufferSentDateTime
   ''' therefore clears the sent state instead of keeping it.
   ''' </summary>
-  Friend Shared Sub Update( _
+  Friend Shared Overloads Sub Update( _
   guidBufferID As Guid, _
     strBufferBatch As String, _
     strBufferRFID As String, _
@@ -424,7 +424,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
   End Sub
 
-  Friend Shared Sub Update( _
+  Friend Shared Overloads Sub Update( _
   guidBufferID As Guid, _
     ParamArray aspParams() As SqlParameter)
 
@@ -478,7 +478,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
   ''' undisposed. If that connection has an open transaction, ADO.NET refuses a command that does
   ''' not carry it, so such a caller cannot use this overload.
   ''' </summary>
-  Friend Shared Sub Update( _
+  Friend Shared Overloads Sub Update( _
     scConnection As SqlConnection, _
   guidBufferID As Guid, _
     strBufferBatch As String, _

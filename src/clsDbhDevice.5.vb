@@ -2,50 +2,6 @@ Imports System.Data.SqlClient
 
 Partial Friend NotInheritable Class clsDbhDevice
 
-    '----- columns that may appear in an ORDER BY clause
-    Private Shared ReadOnly m_astrOrderByColumns() As String = {"DeviceID", "DeviceName", "DeviceIPAddress", "DeviceCode", "DeviceMACAddress", "DeviceUserName", "DevicePassword", "DeviceLocation", "DeviceIsIn", "DeviceCreated", "DeviceIsActive", "DeviceIsNew", "DevicePEPortEntry", "DevicePEPortExit"}
-
-    ''' <summary>
-    ''' Checks a caller-supplied ORDER BY list, because it is joined into the SQL text and cannot be
-    ''' sent as a parameter. Each comma-separated item must be one listed column, optionally
-    ''' followed by ASC or DESC. For example "DeviceName, DeviceCreated DESC" passes and "DeviceName
-    ''' DESC, 1" throws.
-    ''' </summary>
-    Private Shared Function CheckOrderByClause(ByVal strOrderBy As String) As String
-        '----- allow only known columns, each optionally followed by ASC or DESC
-        For Each strItem As String In strOrderBy.Split(","c)
-            ' Splitting on both spaces and tabs and dropping empty entries means "DeviceName
-            ' DESC" counts as two parts.
-            Dim astrParts() As String = strItem.Trim().Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
-            ' An empty string, a doubled or trailing comma, or an item with a third word such as
-            ' "DeviceName DESC X" gives an item of zero or more than two parts, and the whole
-            ' clause is rejected.
-            If astrParts.Length < 1 OrElse astrParts.Length > 2 Then
-                Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-            End If
-            ' Brackets are stripped only for this check; the text passed in reaches the SQL
-            ' unchanged, so "[DeviceName] DESC" and "devicename desc" both pass and both are sent
-            ' as written.
-            Dim strColumn As String = astrParts(0).TrimStart("["c).TrimEnd("]"c)
-            Dim blnFound As Boolean = False
-            For Each strAllowed As String In m_astrOrderByColumns
-                If String.Equals(strAllowed, strColumn, StringComparison.OrdinalIgnoreCase) Then
-                    blnFound = True
-                    Exit For
-                End If
-            Next
-            If Not blnFound Then
-                Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-            End If
-            If astrParts.Length = 2 AndAlso Not (String.Equals(astrParts(1), "ASC", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(astrParts(1), "DESC", StringComparison.OrdinalIgnoreCase)) Then
-                Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-            End If
-        Next
-        ' The input is returned exactly as given rather than rebuilt, so its spacing, brackets and
-        ' case go into the ORDER BY text.
-        Return strOrderBy
-    End Function
-
     ''' <summary>
     ''' Returns a device table filtered by the given parameters, using LIKE for string values and
     ''' "=" for all others, in server order.

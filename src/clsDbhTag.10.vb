@@ -214,7 +214,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Returns the hTag row whose TagID equals the given Guid. The table is empty when no row has
     ''' that ID.
     ''' </summary>
-    Friend Shared Function GetDataSet( _
+    Friend Shared Overloads Function GetDataSet( _
         ByVal guidTagID As Guid) As clsDshTag
 
         Try
@@ -282,7 +282,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' <summary>
     ''' Same as GetDataSet, with an ORDER BY applied to the result of the TagID match.
     ''' </summary>
-    Friend Shared Function GetDataSetSort( _
+    Friend Shared Overloads Function GetDataSetSort( _
         ByVal strOrderBy As String, _
         ByVal guidTagID As Guid) As clsDshTag
 
@@ -924,7 +924,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Loads every row of hTag into a new typed table, on the caller's connection. The connection
     ''' is not disposed here.
     ''' </summary>
-    Friend Shared Function GetDataTable( _
+    Friend Shared Overloads Function GetDataTable( _
             ByVal scConnection As SqlConnection) As clsDbhTag.clsDthTag
 
         Try

@@ -5,7 +5,7 @@ Partial Friend NotInheritable Class clsDbhTag
     '''<summary>
     ''' Returns a clsDthTag filled with all records from the hTag table.
     '''</summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, _
                                             ByVal scConnection As SqlClient.SqlConnection _
                                            ) As clsDthTag
 
@@ -69,7 +69,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Returns a clsDthTag containing records from the hTag
     ''' table that match the supplied paramters.
     '''</summary>
-    Friend Shared Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, _
+    Friend Shared Overloads Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, _
                                         ByVal ParamArray aspParams() As SqlClient.SqlParameter _
                                        ) As clsDthTag
 
@@ -157,7 +157,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Returns a clsDthTag containing records from the hTag
     ''' table that match the supplied paramters.
     '''</summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, _
                                             ByVal scConnection As SqlClient.SqlConnection, _
                                             ByVal ParamArray aspParams() As SqlClient.SqlParameter _
                                            ) As clsDthTag
@@ -408,7 +408,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Returns a clsDthTag filled with a record from the hTag table.
     ''' based on the PK.
     '''</summary>
-    Friend Shared Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, _
+    Friend Shared Overloads Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, _
                                         ByVal guidTagID As Guid _
                                        ) As clsDthTag
 
@@ -467,7 +467,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Returns a clsDthTag filled with a record from the hTag table.
     ''' based on the PK.
     '''</summary>
-    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, _
                                             ByVal scConnection As SqlClient.SqlConnection, _
                                             ByVal guidTagID As Guid _
                                            ) As clsDthTag
@@ -530,7 +530,7 @@ Partial Friend NotInheritable Class clsDbhTag
     '''<summary>
     ''' Returns a clsDshTag filled with all records from the hTag table.
     '''</summary>
-    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection) As clsDshTag
+    Friend Shared Overloads Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection) As clsDshTag
 
         ' Returns every hTag row. Without an ORDER BY, the server does not guarantee the row
         ' order.
@@ -588,7 +588,7 @@ Partial Friend NotInheritable Class clsDbhTag
     '''<summary>
     ''' Returns a clsDshTag filled with all records from the hTag table.
     '''</summary>
-    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataSetSort(ByVal strOrderBy As String, _
                                           ByVal scConnection As SqlClient.SqlConnection _
                                          ) As clsDshTag
 
@@ -646,7 +646,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Returns a clsDshTag containing records from the hTag
     ''' table that match the supplied paramters.
     '''</summary>
-    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, _
+    Friend Shared Overloads Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, _
                                       ByVal ParamArray aspParams() As SqlClient.SqlParameter _
                                      ) As clsDshTag
 
@@ -724,7 +724,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Returns a clsDshTag containing records from the hTag
     ''' table that match the supplied paramters.
     '''</summary>
-    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, _
+    Friend Shared Overloads Function GetDataSetSort(ByVal strOrderBy As String, _
                                           ByVal scConnection As SqlClient.SqlConnection, _
                                           ByVal ParamArray aspParams() As SqlClient.SqlParameter _
                                          ) As clsDshTag

@@ -5,7 +5,7 @@ Partial Friend NotInheritable Class clsDbhTag
     #Region "  Utility Methods  "
 
         ' Get table for given WHERE clause parameters.
-        Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection,
+        Friend Shared Overloads Function GetDataTable(ByVal scConnection As SqlConnection,
                                             ByVal stTransaction As SqlTransaction,
                                             ByVal ParamArray aspParams() As SqlParameter) _
                                             As clsDbhTag.clsDthTag
@@ -85,7 +85,7 @@ Partial Friend NotInheritable Class clsDbhTag
 
 
         ' Get table for given WHERE clause parameters and sort order.
-        Friend Shared Function GetDataTableSort(ByVal strOrderBy As String,
+        Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String,
                                                 ByVal scConnection As SqlConnection,
                                                 ByVal stTransaction As SqlTransaction,
                                                 ByVal ParamArray aspParams() As SqlParameter) _
@@ -305,7 +305,7 @@ Partial Friend NotInheritable Class clsDbhTag
         End Function
 
         ' Get table for given tag ID.
-        Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection,
+        Friend Shared Overloads Function GetDataTable(ByVal scConnection As SqlConnection,
                                             ByVal stTransaction As SqlTransaction,
                                             ByVal guidTagID As Guid) _
                                             As clsDbhTag.clsDthTag
@@ -350,7 +350,7 @@ Partial Friend NotInheritable Class clsDbhTag
         End Function
 
         ' Get table for given tag ID and sort order.
-        Friend Shared Function GetDataTableSort(ByVal strOrderBy As String,
+        Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String,
                                                 ByVal scConnection As SqlConnection,
                                                 ByVal stTransaction As SqlTransaction,
                                                 ByVal guidTagID As Guid) _
@@ -395,7 +395,7 @@ Partial Friend NotInheritable Class clsDbhTag
         End Function
 
         ' Get dataset with all rows.
-        Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection,
+        Friend Shared Overloads Function GetDataSet(ByVal scConnection As SqlConnection,
                                           ByVal stTransaction As SqlTransaction) _
                                           As clsDshTag
             ' Reads all of hTag with no filter, so the whole table is loaded into memory.
@@ -439,7 +439,7 @@ Partial Friend NotInheritable Class clsDbhTag
         End Function
 
         ' Get dataset with all rows in given sort order.
-        Friend Shared Function GetDataSetSort(ByVal strOrderBy As String,
+        Friend Shared Overloads Function GetDataSetSort(ByVal strOrderBy As String,
                                               ByVal scConnection As SqlConnection,
                                               ByVal stTransaction As SqlTransaction) _
                                               As clsDshTag
@@ -482,7 +482,7 @@ Partial Friend NotInheritable Class clsDbhTag
         End Function
 
         ' Get dataset for given WHERE clause parameters.
-        Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection,
+        Friend Shared Overloads Function GetDataSet(ByVal scConnection As SqlConnection,
                                           ByVal stTransaction As SqlTransaction,
                                           ByVal ParamArray aspParams() As SqlParameter) _
                                           As clsDshTag
@@ -544,7 +544,7 @@ Partial Friend NotInheritable Class clsDbhTag
         End Function
 
         ' Get dataset for given WHERE clause parameters and sort order.
-        Friend Shared Function GetDataSetSort(ByVal strOrderBy As String,
+        Friend Shared Overloads Function GetDataSetSort(ByVal strOrderBy As String,
                                               ByVal scConnection As SqlConnection,
                                               ByVal stTransaction As SqlTransaction,
                                               ByVal ParamArray aspParams() As SqlParameter) _

@@ -484,7 +484,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Reads the single hTag row with the given TagID. If no row matches, the returned data set has
     ''' an empty hTag table.
     ''' </summary>
-    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal guidTagID As System.Guid) As clsDshTag
+    Friend Shared Overloads Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal guidTagID As System.Guid) As clsDshTag
         Dim dshTag As clsDshTag
         Try
             Dim strSQLBase As String

@@ -14,7 +14,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' with the same TagID. Any error from the connection or the insert reaches the caller as an
     ''' ApplicationException, except ThreadAbortException.
     ''' </summary>
-    Friend Shared Sub Insert(ByVal guidTagID As Guid, _
+    Friend Shared Overloads Sub Insert(ByVal guidTagID As Guid, _
                            ByVal strTagTagNo As String, _
                            ByVal strTagRFiD As String, _
                            ByVal strTagARGTReferenceNo As String, _

@@ -41,7 +41,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' <param name="dtTagImportedDate"></param>
     ''' <param name="blnTagSentToNav"></param>
     ''' <returns>System.Guid</returns>
-    Friend Shared Function Insert( _
+    Friend Shared Overloads Function Insert( _
             ByVal scConnection As SqlClient.SqlConnection, _
             ByVal strTagTagNo As String, _
             ByVal strTagRFiD As String, _

@@ -17,7 +17,7 @@ Partial Friend NotInheritable Class clsDbhTag
   ''' or an argument without a value is stored as SQL NULL, not as an empty string; an empty string
   ''' is sent as an empty string.
   ''' </summary>
-  Friend Shared Sub Insert(ByVal scConnection As SqlConnection, _
+  Friend Shared Overloads Sub Insert(ByVal scConnection As SqlConnection, _
       ByVal guidTagID As Guid, _
       ByVal strTagTagNo As String, _
       ByVal strTagRFiD As String, _

@@ -8,7 +8,7 @@ Partial Friend NotInheritable Class clsDbhTag
 	''' has a pending transaction, that transaction must be the one passed here or the command will
 	''' not run.
 	''' </summary>
-	Friend Shared Sub Insert(ByVal scConnection As SqlClient.SqlConnection, _
+	Friend Shared Overloads Sub Insert(ByVal scConnection As SqlClient.SqlConnection, _
 	 ByVal stTransaction As SqlClient.SqlTransaction, _
 	 ByVal guidTagID As System.Guid, _
 	 ByVal strTagTagNo As String, _

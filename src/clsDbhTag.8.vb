@@ -3,7 +3,7 @@ Partial Friend NotInheritable Class clsDbhTag
     '=========================================================================
     '= hTag Update method.                                                   =
     '=========================================================================
-    Friend Shared Sub Update(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal stTransaction As System.Data.SqlClient.SqlTransaction,
+    Friend Shared Overloads Sub Update(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal stTransaction As System.Data.SqlClient.SqlTransaction,
                                  ByVal guidTagID As Guid,
                                  ByVal strTagTagNo As String,
                                  ByVal strTagRFiD As String,
@@ -305,7 +305,7 @@ Partial Friend NotInheritable Class clsDbhTag
     '=========================================================================
     '= hTag Update method.                                                   =
     '=========================================================================
-    Friend Shared Sub Update(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal stTransaction As System.Data.SqlClient.SqlTransaction,
+    Friend Shared Overloads Sub Update(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal stTransaction As System.Data.SqlClient.SqlTransaction,
                                  ByVal guidTagID As Guid,
                                  ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter)
         ' Only the columns named by the passed parameters are changed. Each name without its
@@ -748,7 +748,7 @@ Partial Friend NotInheritable Class clsDbhTag
     '=========================================================================
     '= hTag.GetDataTable method.                                              =
     '=========================================================================
-    Friend Shared Function GetDataTable() As clsDbhTag.clsDthTag
+    Friend Shared Overloads Function GetDataTable() As clsDbhTag.clsDthTag
         ' The table is created inside the Using blocks but never disposed here, so the caller owns
         ' the returned table.
         Dim dtTemp As clsDbhTag.clsDthTag

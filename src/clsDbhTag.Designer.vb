@@ -8,7 +8,7 @@ Partial Friend NotInheritable Class clsDbhTag
         
         Public Delegate Sub hTagRowChangeEventHandler(ByVal sender As Object, ByVal e As clsDthTagRowChangeEventArgs)
         
-        Public Function AddhTagRow( _
+        Public Overloads Function AddhTagRow( _
                     ByVal TagID As System.Guid,  _
                     ByVal TagTagNo As String,  _
                     ByVal TagRFiD As String,  _

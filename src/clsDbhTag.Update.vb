@@ -5,7 +5,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' field must pass the current values of all the others; a Nothing argument becomes NULL, while
     ''' an empty string is stored as an empty string. The connection must already be open.
     ''' </summary>
-    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, _
+    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, _
                              ByVal guidTagID As System.Guid, _
                              ByVal strTagTagNo As System.String, _
                              ByVal strTagRFiD As System.String, _
@@ -313,7 +313,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' one parameter is needed, otherwise the SET list is empty and the statement fails. A Value of
     ''' Nothing is sent as not supplied, so use DBNull.Value to write NULL.
     ''' </summary>
-    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal guidTagID As System.Guid, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
+    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal guidTagID As System.Guid, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
         Dim strSQL As String
         Dim lstSQLParams As New List(Of String)
         Try

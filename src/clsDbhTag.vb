@@ -4,7 +4,7 @@ Partial Friend NotInheritable Class clsDbhTag
     ''' Insert record to import history table "hTag".
     ''' </summary>
     ''' <returns>The new unique identification for the data row.</returns>
-    Friend Shared Function Insert(ByVal strTagTagNo As String,
+    Friend Shared Overloads Function Insert(ByVal strTagTagNo As String,
                                   ByVal strTagRFiD As String,
                                   ByVal strTagARGTReferenceNo As String,
                                   ByVal strTagLocationCode As String,

@@ -6,6 +6,8 @@ Module mdlDeclaration
 
     Public g_strConnectionString As String
 
+    Public g_appSettings As clsAppSettings = clsAppSettings.LoadSettings()
+
     Public Const g_strAppSettingFileName As String = "AppSettings.xml"
     Public Const g_AdminPassword As String = "<ADMIN_PASSWORD>"
 
