@@ -622,9 +622,9 @@ Partial Friend NotInheritable Class clsDbhBuffer
                     Dim dbValue As Object
                     dbValue = cmd.ExecuteScalar
 
-                    ' A NULL BufferCreated leaves the result at the default Date value (1 January
-                    ' 0001), which is returned instead of an error.
-                    If dbValue IsNot DBNull.Value Then
+                    ' No reads (Nothing) or a NULL BufferCreated leaves the result at the default
+                    ' Date value (1 January 0001), which is returned instead of an error.
+                    If dbValue IsNot Nothing AndAlso dbValue IsNot DBNull.Value Then
                         ' If the column comes back as a date, CStr formats it with the current
                         ' culture before ParseDate reads it back.
                         dateLastestRecord = clsMethods.ParseDate(CStr(dbValue)).Value
@@ -652,6 +652,8 @@ Partial Friend NotInheritable Class clsDbhBuffer
         ' second. Example: 10:15:30.400 becomes 10:15:31.400, then 10:15:31.000, and the query
         ' keeps only reads strictly after 10:15:31.000. Any read from 10:15:30.400 through
         ' 10:15:31.000 is not returned.
+        ' A cutoff before the earliest SQL Server datetime (no reads yet) starts from that one.
+        If dtFromDate < SqlTypes.SqlDateTime.MinValue.Value Then dtFromDate = SqlTypes.SqlDateTime.MinValue.Value
         dtFromDate = dtFromDate.AddSeconds(1)
 
         Try

@@ -85,6 +85,7 @@ Module mdlStartUp
                     Using frm As New frmSiteList
                         If frm.ShowDialog() = DialogResult.OK Then
                             g_appSettings.SiteID = frm.SelectedSiteID
+                            g_appSettings.SiteName = frm.SelectedSiteName
                             g_appSettings.SaveSettings()
                             g_intSiteID = frm.SelectedSiteID
                             g_strSiteName = frm.SelectedSiteName
