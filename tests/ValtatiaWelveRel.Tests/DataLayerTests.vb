@@ -118,23 +118,17 @@ Public Class DataLayerTests
         Assert.Equal({"Beta", "Zeta"}, astrNames.Where(Function(s) s = "Alpha" OrElse s = "Beta" OrElse s = "Zeta"))
     End Sub
 
-    Private Sub InsertRead(ByVal strBatch As String, ByVal strRFID As String, ByVal dtCreated As Date, ByVal intSiteID As Integer)
-        m_sisServer.Execute("INSERT INTO hBuffer (BufferID, BufferBatch, BufferRFID, BufferReaderName, BufferReaderCode, BufferDirection, BufferLatitude, BufferLongitude, BufferCreated, SiteID) " &
-                            "VALUES (@ID, @Batch, @RFID, 'Gate', 'G', 'IN', 0, 0, @Created, @SiteID)",
-                            "@ID", Guid.NewGuid(), "@Batch", strBatch, "@RFID", strRFID, "@Created", dtCreated, "@SiteID", intSiteID)
-    End Sub
-
     <Fact>
     Public Sub MonitorQueriesGiveTheSitesLatestAndFirstNewReads()
         Dim strKey As String = Guid.NewGuid().ToString("N").Substring(0, 8)
         InsertTag("A" & strKey, "L1", 7, "Smith")
         InsertTag("B" & strKey, "L2", 8, "Jones")
         Dim dtDay As New Date(2026, 11, 20)
-        InsertRead("X" & strKey, "A" & strKey, dtDay.AddHours(10), 41)
-        InsertRead("X" & strKey, "A" & strKey, dtDay.AddHours(10).AddMinutes(5), 41)
-        InsertRead("Y" & strKey, "A" & strKey, dtDay.AddHours(10).AddMinutes(6), 41)
-        InsertRead("Y" & strKey, "B" & strKey, dtDay.AddHours(10).AddMinutes(7), 41)
-        InsertRead("Z" & strKey, "A" & strKey, dtDay.AddHours(10).AddMinutes(8), 42)
+        m_sisServer.InsertRead("X" & strKey, "A" & strKey, dtDay.AddHours(10), 41)
+        m_sisServer.InsertRead("X" & strKey, "A" & strKey, dtDay.AddHours(10).AddMinutes(5), 41)
+        m_sisServer.InsertRead("Y" & strKey, "A" & strKey, dtDay.AddHours(10).AddMinutes(6), 41)
+        m_sisServer.InsertRead("Y" & strKey, "B" & strKey, dtDay.AddHours(10).AddMinutes(7), 41)
+        m_sisServer.InsertRead("Z" & strKey, "A" & strKey, dtDay.AddHours(10).AddMinutes(8), 42)
 
         Assert.Equal(dtDay.AddHours(10).AddMinutes(7), clsDbhBuffer.GetLatestRecordDate(41))
         Dim dtReads As DataTable = clsDbhBuffer.GetRFIDDataTable(dtDay.AddHours(10).AddMinutes(1), 41)

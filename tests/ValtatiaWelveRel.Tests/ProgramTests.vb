@@ -11,12 +11,6 @@ Public Class ProgramTests
         g_strConnectionString = sisServer.ConnectionString
     End Sub
 
-    Private Sub InsertRead(ByVal strBatch As String, ByVal strRFID As String, ByVal dtCreated As Date, ByVal intSiteID As Integer)
-        m_sisServer.Execute("INSERT INTO hBuffer (BufferID, BufferBatch, BufferRFID, BufferReaderName, BufferReaderCode, BufferDirection, BufferLatitude, BufferLongitude, BufferCreated, SiteID) " &
-                            "VALUES (@ID, @Batch, @RFID, 'Gate', 'G', 'IN', 0, 0, @Created, @SiteID)",
-                            "@ID", Guid.NewGuid(), "@Batch", strBatch, "@RFID", strRFID, "@Created", dtCreated, "@SiteID", intSiteID)
-    End Sub
-
     Private Sub InsertTag(ByVal strRFID As String, ByVal strLotNo As String)
         m_sisServer.Execute("INSERT INTO hTag (TagID, TagRFiD, TagLotNo, TagGrowerNo, TagGrowerName) VALUES (@ID, @RFID, @LotNo, 7, 'Smith')",
                             "@ID", Guid.NewGuid(), "@RFID", strRFID, "@LotNo", strLotNo)
@@ -89,9 +83,9 @@ Public Class ProgramTests
     Public Sub RFIDLogShowsTodaysFirstReadsByBatch()
         Dim strKey As String = Guid.NewGuid().ToString("N").Substring(0, 8)
         InsertTag("R" & strKey, "L1")
-        InsertRead("A" & strKey, "R" & strKey, Date.Today.AddHours(12), 51)
-        InsertRead("A" & strKey, "R" & strKey, Date.Today.AddHours(13), 51)
-        InsertRead("B" & strKey, "R" & strKey, Date.Today.AddHours(14), 51)
+        m_sisServer.InsertRead("A" & strKey, "R" & strKey, Date.Today.AddHours(12), 51)
+        m_sisServer.InsertRead("A" & strKey, "R" & strKey, Date.Today.AddHours(13), 51)
+        m_sisServer.InsertRead("B" & strKey, "R" & strKey, Date.Today.AddHours(14), 51)
         g_intSiteID = 51
         g_strSiteName = "North"
         Using frm As New frmRFIDLog
@@ -149,7 +143,7 @@ Public Class ProgramTests
     <Fact>
     Public Sub ProgramStartsAndSavesTheSitesLatestReadAsBaseline()
         Dim strKey As String = Guid.NewGuid().ToString("N").Substring(0, 8)
-        InsertRead("S" & strKey, "R" & strKey, New Date(2026, 11, 30, 8, 15, 42), 61)
+        m_sisServer.InsertRead("S" & strKey, "R" & strKey, New Date(2026, 11, 30, 8, 15, 42), 61)
         Dim apsRead = RunProgram(New clsAppSettings With {.SQLConnectionString = m_sisServer.ConnectionString, .SiteID = 61, .SiteName = "South"},
                                  Function(aps) True, Sub() Return)
         Assert.Equal("30/11/2026 08:15:42", apsRead.LastRFIDRecordDate)
@@ -159,10 +153,10 @@ Public Class ProgramTests
     Public Sub MonitorTickMovesTheBaselineToANewRead()
         Dim strKey As String = Guid.NewGuid().ToString("N").Substring(0, 8)
         InsertTag("R" & strKey, "L1")
-        InsertRead("M" & strKey, "R" & strKey, New Date(2026, 11, 30, 8, 0, 0), 62)
+        m_sisServer.InsertRead("M" & strKey, "R" & strKey, New Date(2026, 11, 30, 8, 0, 0), 62)
         Dim apsRead = RunProgram(New clsAppSettings With {.SQLConnectionString = m_sisServer.ConnectionString, .SiteID = 62, .SiteName = "East"},
                                  Function(aps) aps.LastRFIDRecordCheck <> "",
-                                 Sub() InsertRead("N" & strKey, "R" & strKey, New Date(2026, 11, 30, 9, 0, 0), 62))
+                                 Sub() m_sisServer.InsertRead("N" & strKey, "R" & strKey, New Date(2026, 11, 30, 9, 0, 0), 62))
         Assert.Equal("30/11/2026 09:00:00", apsRead.LastRFIDRecordDate)
         Assert.NotEqual("", apsRead.LastRFIDRecordCheck)
     End Sub

@@ -53,6 +53,15 @@ Public Class StandInServer
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Adds a read of the tag at the site. The data layer's Insert leaves SiteID out.
+    ''' </summary>
+    Public Sub InsertRead(ByVal strBatch As String, ByVal strRFID As String, ByVal dtCreated As Date, ByVal intSiteID As Integer)
+        Execute("INSERT INTO hBuffer (BufferID, BufferBatch, BufferRFID, BufferReaderName, BufferReaderCode, BufferDirection, BufferLatitude, BufferLongitude, BufferCreated, SiteID) " &
+                "VALUES (@ID, @Batch, @RFID, 'Gate', 'G', 'IN', 0, 0, @Created, @SiteID)",
+                "@ID", Guid.NewGuid(), "@Batch", strBatch, "@RFID", strRFID, "@Created", dtCreated, "@SiteID", intSiteID)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Process.GetProcessById(m_pServer.Id).Kill()
         m_pServer.WaitForExit()
