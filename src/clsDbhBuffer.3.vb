@@ -9,14 +9,16 @@ Partial Friend NotInheritable Class clsDbhBuffer
     ''' Checks a caller-supplied ORDER BY expression before it is concatenated into the SQL text.
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        ' Only letters, digits, underscore, whitespace, square brackets, commas and dots are
-        ' allowed, because this text goes into the SQL as is and cannot be sent as a parameter.
-        ' For example "[BufferCreated] DESC, [BufferRFID]" passes, while text with a quote,
-        ' semicolon, dash or parenthesis throws.
-        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+        ' Each comma-separated term must be one column name, bare or in brackets and optionally
+        ' after a table name and a dot, then an optional ASC or DESC, because this text goes into
+        ' the SQL as is and cannot be sent as a parameter. For example "[BufferCreated] DESC,
+        ' hBuffer.[BufferRFID]" passes, while a quote, semicolon, parenthesis or any further word
+        ' throws.
+        Dim strTerm As String = "\s*(?:(?:\[\w+\]|\w+)\.)?(?:\[\w+\]|\w+)(?:\s+(?:ASC|DESC))?\s*"
+        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^" & strTerm & "(?:," & strTerm & ")*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
             Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
         End If
-        ' Nothing is returned unchanged. Only the characters are checked, not whether the names
+        ' Nothing is returned unchanged. Only the form is checked, not whether the names
         ' are real columns; a wrong column name is reported by the server when the query runs.
         Return strOrderBy
     End Function

@@ -20,20 +20,15 @@ Partial Friend NotInheritable Class clsDbhBuffer
 	                                      ByVal guidBufferID As Guid) As clsDshBuffer
 
 		' Every failure inside this Try reaches the caller as an ApplicationException with the
-		' original as InnerException, including the ArgumentException from the sort check just
+		' original as InnerException, including the exception from the sort check just
 		' below. Only a ThreadAbortException escapes unwrapped, because its catch is listed before
 		' the general one.
 		Try
 
-			' Only column names, brackets, commas and ASC/DESC are allowed in the sort clause
-			If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],.]*$") Then
-				' The pattern admits letters, digits, underscore, whitespace, square brackets,
-				' commas and dots. So "[BufferCreated] DESC, hBuffer.BufferRFID" passes, while
-				' anything with a semicolon, quote, hyphen or parenthesis is rejected. strOrderBy
-				' is pasted into the SQL text rather than passed as a parameter, so this pattern
-				' alone decides what can reach the server.
-				Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-			End If
+			' Only column names, brackets, commas and ASC/DESC are allowed in the sort clause.
+			' strOrderBy is pasted into the SQL text rather than passed as a parameter, so
+			' CheckOrderBy alone decides what can reach the server.
+			CheckOrderBy(strOrderBy)
 
 			' Initialise variables
 			Dim strSQL As String = "SELECT " & _
@@ -738,11 +733,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 		Try
 
 			' Only column names, brackets, commas and ASC/DESC are allowed in the sort clause
-			If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],.]*$") Then
-				' "[BufferCreated] DESC, [BufferRFID]" passes; a semicolon, quote or parenthesis
-				' does not.
-				Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-			End If
+			CheckOrderBy(strOrderBy)
 
 			' Initialise variables
 			Dim strSQL As String = "SELECT " & _
@@ -921,9 +912,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 			End If
 
 			' Only column names, brackets, commas and ASC/DESC are allowed in the sort clause
-			If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],.]*$") Then
-				Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-			End If
+			CheckOrderBy(strOrderBy)
 			' ORDER BY has to follow the WHERE clause in T-SQL, so it is appended last, with a
 			' leading space to separate it from the table name or the last condition. Example:
 			' "... FROM [hBuffer] WHERE [BufferIsSent] = @BufferIsSent ORDER BY [BufferCreated]
@@ -1098,9 +1087,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 			End If
 
 			' Only column names, brackets, commas and ASC/DESC are allowed in the sort clause
-			If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],.]*$") Then
-				Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-			End If
+			CheckOrderBy(strOrderBy)
 			' Example: "... WHERE [BufferRFID] LIKE @BufferRFID ORDER BY [BufferCreated] DESC".
 			strSQL &= " ORDER BY " & strOrderBy
 

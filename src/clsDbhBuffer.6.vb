@@ -88,15 +88,15 @@ Partial Friend NotInheritable Class clsDbhBuffer
     Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidBufferID As Guid) As clsDthBuffer
         Try
 
-            ' The ORDER BY text comes from strOrderBy unchanged and must name columns of this
-            ' SELECT.
+            ' The ORDER BY text comes from strOrderBy unchanged once CheckOrderBy has passed it,
+            ' and must name columns of this SELECT.
             Dim strSQL As String = _
                "SELECT" & _
                " [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] " & _
                "FROM [hBuffer] " & _
                "WHERE " & _
                "[BufferID] = @BufferID " & _
-               "ORDER BY " & strOrderBy
+               "ORDER BY " & CheckOrderBy(strOrderBy)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 scCmd.Parameters.AddWithValue("@BufferID", guidBufferID)
@@ -158,7 +158,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
                "SELECT" & _
                " [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] " & _
                "FROM [hBuffer] " & _
-               "ORDER BY " & strOrderBy
+               "ORDER BY " & CheckOrderBy(strOrderBy)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 Using sdaDA As New SqlDataAdapter(scCmd)
@@ -251,10 +251,10 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
 
-            ' strOrderBy is appended as SQL text, not as a parameter. It must be a valid ORDER BY
-            ' list for this SELECT, e.g. "[BufferCreated] DESC". Empty text leaves a bare ORDER BY
-            ' and the query fails.
-            strSQL &= " ORDER BY " & strOrderBy
+            ' strOrderBy is appended as SQL text, not as a parameter, once CheckOrderBy has passed
+            ' it. It must be a valid ORDER BY list for this SELECT, e.g. "[BufferCreated] DESC".
+            ' Nothing leaves a bare ORDER BY and the query fails.
+            strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 scCmd.Parameters.AddRange(aspParams)
@@ -349,7 +349,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
 
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 scCmd.Parameters.AddRange(aspParams)

@@ -515,10 +515,10 @@ Partial Friend NotInheritable Class clsDbhDevice
 
 		Try
 
-			' strOrderBy is appended as it stands, so it must be a valid ORDER BY list over
-			' hDevice columns, e.g. "[DeviceName] DESC". An empty string leaves a bare ORDER BY
-			' and the query fails.
-			Dim strSql As String = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice] ORDER BY " & strOrderBy
+			' strOrderBy is appended as CheckOrderByClause rebuilds it, so it must be a valid
+			' ORDER BY list over hDevice columns, e.g. "[DeviceName] DESC". An empty string is
+			' refused by that check.
+			Dim strSql As String = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice] ORDER BY " & CheckOrderByClause(strOrderBy)
 
 			Using scConnection As New SqlClient.SqlConnection(mdlDeclaration.g_strConnectionString)
 
@@ -646,7 +646,7 @@ Partial Friend NotInheritable Class clsDbhDevice
 			If liWhereClauses.Count > 0 Then strSql &= " WHERE " & Join(liWhereClauses.ToArray, " AND ")
 
 			' Add sorting expression to the SELECT statement.
-			strSql &= " ORDER BY " & strOrderBy
+			strSql &= " ORDER BY " & CheckOrderByClause(strOrderBy)
 
 			Using scConnection As New SqlClient.SqlConnection(mdlDeclaration.g_strConnectionString)
 

@@ -977,18 +977,15 @@ Partial Friend NotInheritable Class clsDbhDevice
 #Region "Procedure: CheckOrderBy"
     ''' <summary>
     ''' Checks a caller-supplied ORDER BY text before it is concatenated into a statement. A sort
-    ''' clause cannot be sent as a SqlParameter, so this pattern is the only gate on that text.
+    ''' clause cannot be sent as a SqlParameter, so this check is the only gate on that text.
     ''' </summary>
     Private Shared Sub CheckOrderBy(ByVal strOrderBy As String)
-        ' A null or empty value returns here without being checked against the pattern.
+        ' A null or empty value returns here without being checked.
         If String.IsNullOrEmpty(strOrderBy) Then Return
-        ' Only letters, digits, underscore, whitespace, square brackets, commas and periods may
-        ' appear, because the text is put into the SQL as written. "[DeviceName] ASC,
-        ' [DeviceCreated] DESC" passes; "DeviceName;" or "LEN(DeviceName)" is rejected by the
-        ' semicolon or the parentheses.
-        If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then
-            Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-        End If
+        ' Only hDevice column names, each with an optional ASC or DESC, may appear, because the
+        ' text is put into the SQL as written. "[DeviceName] ASC, [DeviceCreated] DESC" passes;
+        ' "DeviceName;" or "LEN(DeviceName)" is rejected.
+        CheckOrderByClause(strOrderBy)
     End Sub
 #End Region
 End Class

@@ -124,7 +124,7 @@ Partial Friend NotInheritable Class clsDbhDevice
             ' it. ORDER BY must follow WHERE in the SQL text.
             If listWhere.Count > 0 Then sSQL &= " WHERE " & Join(listWhere.ToArray, " AND ")
             ' Only column names, brackets, commas and sort directions are allowed in the ORDER BY clause
-            If Not System.Text.RegularExpressions.Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\.,\s]+$") Then Throw New System.ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+            CheckOrderByClause(If(strOrderBy, ""))
             ' strOrderBy goes into the SQL text as raw text, because column names and sort
             ' directions cannot be passed as parameters. This is why the check above must stay in
             ' front of this line. Example: "[DeviceName] DESC, DeviceCode" passes, while a value
@@ -208,7 +208,7 @@ Partial Friend NotInheritable Class clsDbhDevice
         Dim dsDevice As clsDshDevice
         Try
             ' Only column names, brackets, commas and sort directions are allowed in the ORDER BY clause
-            If Not System.Text.RegularExpressions.Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\.,\s]+$") Then Throw New System.ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+            CheckOrderByClause(If(strOrderBy, ""))
             ' SQL query string to obtain the record
             sSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice] WHERE [DeviceID] = @DeviceID ORDER BY " & strOrderBy
             ' The SQL text already holds strOrderBy here. It is safe to send only because the
@@ -597,7 +597,7 @@ Partial Friend NotInheritable Class clsDbhDevice
         Dim dtDevice As clsDbhDevice.clsDthDevice
         Try
             ' Only column names, brackets, commas and sort directions are allowed in the ORDER BY clause
-            If Not System.Text.RegularExpressions.Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\.,\s]+$") Then Throw New System.ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+            CheckOrderByClause(If(strOrderBy, ""))
             ' SQL query string to obtain all records
             sSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice] ORDER BY " & strOrderBy
             Using sqlCmd As New System.Data.SqlClient.SqlCommand(sSQL, scConnection, stTransaction)
@@ -684,7 +684,7 @@ Partial Friend NotInheritable Class clsDbhDevice
             Next
             If listWhere.Count > 0 Then sSQL &= " WHERE " & Join(listWhere.ToArray, " AND ")
             ' Only column names, brackets, commas and sort directions are allowed in the ORDER BY clause
-            If Not System.Text.RegularExpressions.Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\.,\s]+$") Then Throw New System.ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+            CheckOrderByClause(If(strOrderBy, ""))
             sSQL &= " ORDER BY " & strOrderBy
             Using sqlCmd As New System.Data.SqlClient.SqlCommand(sSQL, scConnection, stTransaction)
                 ' Fill in the parameters

@@ -185,12 +185,8 @@ Partial Friend NotInheritable Class clsDbhTag
                 strSql &= " WHERE " & Join(arrWhereClauses.ToArray, " AND ")
             End If
 
-            If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 OrElse InStr(strOrderBy, "'") > 0 Then
-                Throw New ApplicationException("Invalid sort order: " & strOrderBy)
-            End If
-
             ' The ORDER BY is added after the WHERE clause, which T-SQL requires.
-            strSql &= " ORDER BY " & strOrderBy
+            strSql &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             Using scConnection As New SqlConnection(g_strConnectionString)
                 scConnection.Open()
@@ -289,11 +285,9 @@ Partial Friend NotInheritable Class clsDbhTag
         Try
             Dim strSql As String
 
-            ' The sort text is checked before the query is built. The same four sequences are
-            ' refused as in GetDataSetLikeSort, and the rest is appended verbatim after ORDER BY.
-            If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 OrElse InStr(strOrderBy, "'") > 0 Then
-                Throw New ApplicationException("Invalid sort order: " & strOrderBy)
-            End If
+            ' The sort text is checked before the query is built, as in GetDataSetLikeSort, and
+            ' then appended verbatim after ORDER BY.
+            CheckOrderBy(strOrderBy)
 
             strSql = "SELECT " & _
                 "[TagID], " & _

@@ -11,7 +11,7 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' Returns every hTag row, sorted by strOrderBy. That text goes into the query exactly as
         ' given, so it must be a valid ORDER BY list of hTag columns, such as "[TagSeason],
-        ' [TagLotNo] DESC". Otherwise the server rejects the statement.
+        ' [TagLotNo] DESC". Otherwise CheckOrderBy rejects it.
         Dim sSQL_ As String
         Dim dtData_ As clsDthTag
 
@@ -29,7 +29,7 @@ Partial Friend NotInheritable Class clsDbhTag
                     "[TagDateCreated], [TagTimeCreated], [TagUserCreated], [TagGPSMappingRequired], [TagGPSMappingCompleted], " & _
                     "[TagImportedDate], [TagSentToNav] " & _
                     "FROM [hTag] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
@@ -197,7 +197,7 @@ Partial Friend NotInheritable Class clsDbhTag
                 sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
             End If
             ' Append the ORDER BY to the SQL Statement
-            sSQL_ &= " ORDER BY " & strOrderBy
+            sSQL_ &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
@@ -369,7 +369,7 @@ Partial Friend NotInheritable Class clsDbhTag
                 sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
             End If
             ' Append the ORDER BY to the SQL Statement
-            sSQL_ &= " ORDER BY " & strOrderBy
+            sSQL_ &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
@@ -489,7 +489,7 @@ Partial Friend NotInheritable Class clsDbhTag
                     "[TagImportedDate], [TagSentToNav] " & _
                     "FROM [hTag] " & _
                     "WHERE [TagID] = @TagID " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
@@ -608,7 +608,7 @@ Partial Friend NotInheritable Class clsDbhTag
                     "[TagDateCreated], [TagTimeCreated], [TagUserCreated], [TagGPSMappingRequired], [TagGPSMappingCompleted], " & _
                     "[TagImportedDate], [TagSentToNav] " & _
                     "FROM [hTag] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
@@ -764,7 +764,7 @@ Partial Friend NotInheritable Class clsDbhTag
                 sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
             End If
             ' Append the ORDER BY to the SQL Statement
-            sSQL_ &= " ORDER BY " & strOrderBy
+            sSQL_ &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 

@@ -690,18 +690,15 @@ Partial Friend NotInheritable Class clsDbhTag
 #Region "Helpers"
 
    ''' <summary>
-   ''' <para>Rejects a sort order that contains anything other than column names,
-   ''' brackets, commas, dots and spaces (e.g. "TagTagNo DESC, [TagSeason]").</para>
+   ''' <para>Rejects a sort order that is anything other than hTag column names, each with an
+   ''' optional direction (e.g. "TagTagNo DESC, [TagSeason]").</para>
    ''' </summary>
    ''' <param name="strOrderBy">The sort order.</param>
-   ''' <exception cref="ApplicationException">Thrown if the sort order contains other characters.</exception>
+   ''' <exception cref="ApplicationException">Thrown if the sort order holds anything else.</exception>
    Private Shared Sub ValidateOrderBy(ByVal strOrderBy As String)
-      ' The pattern allows only word characters, square brackets, commas, dots and whitespace, so
-      ' ';', quotes, '-', '=' and parentheses are rejected. "TagSeason DESC, [TagLotNo]" passes,
-      ' and so does an empty string because of the '*'. Nothing skips the check entirely.
-      If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
-         Throw New ApplicationException("Invalid sort order: " & strOrderBy)
-      End If
+      ' CheckOrderBy rejects ';', quotes, '-', '=', parentheses, further words and an empty
+      ' string. "TagSeason DESC, [TagLotNo]" passes. Nothing skips the check entirely.
+      CheckOrderBy(strOrderBy)
    End Sub
 
 #End Region

@@ -91,9 +91,9 @@ Partial Friend NotInheritable Class clsDbhTag
                                                 ByVal ParamArray aspParams() As SqlParameter) _
                                                 As clsDbhTag.clsDthTag
             ' Filters the same way as GetDataTable, then appends strOrderBy after the WHERE
-            ' clause. strOrderBy is inserted as written, so it must be a valid sort list such as
-            ' "[TagGrowerNo], [TagBaleNo] DESC". An empty string leaves "ORDER BY" with nothing
-            ' after it, and the query fails.
+            ' clause. strOrderBy is inserted as written once CheckOrderBy has passed it, so it must
+            ' be a valid sort list such as "[TagGrowerNo], [TagBaleNo] DESC". An empty string is
+            ' refused by that check.
             Const THIS_METHOD_NAME As String = "clsDbhTag.GetDataTable"
 
             Try
@@ -133,7 +133,7 @@ Partial Friend NotInheritable Class clsDbhTag
                     strSql += " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
                 ' Add sort order
-                strSql += " ORDER BY " & strOrderBy
+                strSql += " ORDER BY " & CheckOrderBy(strOrderBy)
                 ' Create command, add parameters, and fill table 
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     ' Add parameters
@@ -281,7 +281,7 @@ Partial Friend NotInheritable Class clsDbhTag
                     strSql += " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
                 ' Add sort order
-                strSql += " ORDER BY " & strOrderBy
+                strSql += " ORDER BY " & CheckOrderBy(strOrderBy)
                 ' Create command, add parameters, and fill table 
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     ' Add parameters
@@ -371,7 +371,7 @@ Partial Friend NotInheritable Class clsDbhTag
                          "[TagPaddockName], [TagPrintSequence], [TagPrintSet], [TagReceipted], " &
                          "[TagDateCreated], [TagTimeCreated], [TagUserCreated], " &
                          "[TagGPSMappingRequired], [TagGPSMappingCompleted], [TagImportedDate], " &
-                         "[TagSentToNav] FROM [hTag] WHERE [TagID] = @TagID ORDER BY " & strOrderBy
+                         "[TagSentToNav] FROM [hTag] WHERE [TagID] = @TagID ORDER BY " & CheckOrderBy(strOrderBy)
                 ' Create command, add parameters, and fill table 
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     ' Add parameters
@@ -460,7 +460,7 @@ Partial Friend NotInheritable Class clsDbhTag
                          "[TagPaddockName], [TagPrintSequence], [TagPrintSet], [TagReceipted], " &
                          "[TagDateCreated], [TagTimeCreated], [TagUserCreated], " &
                          "[TagGPSMappingRequired], [TagGPSMappingCompleted], [TagImportedDate], " &
-                         "[TagSentToNav] FROM [hTag] ORDER BY " & strOrderBy
+                         "[TagSentToNav] FROM [hTag] ORDER BY " & CheckOrderBy(strOrderBy)
                 ' Create command and fill dataset
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     Using adtToFill As SqlDataAdapter = New SqlDataAdapter(cmdToExecute)
@@ -583,7 +583,7 @@ Partial Friend NotInheritable Class clsDbhTag
                     strSql += " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
                 ' Add sort order
-                strSql += " ORDER BY " & strOrderBy
+                strSql += " ORDER BY " & CheckOrderBy(strOrderBy)
                 ' Create command, add parameters, and fill dataset
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     ' Add parameters

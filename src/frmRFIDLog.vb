@@ -4,9 +4,9 @@ Public Class frmRFIDLog
 
         Try
             Dim dt As DataTable = clsDbhBuffer.GetRFIDDataTable(DateTime.Today, g_intSiteID)
-            ' With no rows for today the grid is left as it was, so earlier data stays on screen.
+            ' With no rows for today the grid is emptied, so no earlier day's rows stay on screen.
+            gvRFID.DataSource = dt
             If dt.Rows.Count > 0 Then
-                gvRFID.DataSource = dt
                 ' Groups rows by Batch, so ExpandAll has to follow to open every group.
                 gvRFID.DisplayLayout.Bands(0).SortedColumns.Add("Batch", True, True)
                 gvRFID.Rows.ExpandAll(True)

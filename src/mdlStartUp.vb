@@ -49,8 +49,9 @@ Module mdlStartUp
     Private Sub m_dbMenu_Click(sender As System.Object, e As System.EventArgs) Handles m_dbMenu.Click
         Using frm As New frmAdminPass
             If frm.ShowDialog() = DialogResult.OK Then
-                Dim frmSetting As New frmDatabaseConnection
-                frmSetting.ShowDialog()
+                Using frmSetting As New frmDatabaseConnection
+                    frmSetting.ShowDialog()
+                End Using
             End If
         End Using
     End Sub
@@ -124,9 +125,9 @@ Module mdlStartUp
 
                     Dim dtLatestRFID As Date = clsDbhBuffer.GetLatestRecordDate(g_intSiteID)
                     ' Sets the baseline so the first tick reports only records newer than startup.
-                    ' CDate in the tick handler reads this string back, so this format and that
-                    ' parse must stay in step.
-                    g_appSettings.LastRFIDRecordDate = dtLatestRFID.ToString("dd/MM/yyyy HH:mm:ss")
+                    ' ParseExact in the tick handler reads this string back, so this format and
+                    ' that parse must stay in step, in any regional settings.
+                    g_appSettings.LastRFIDRecordDate = dtLatestRFID.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
                     g_appSettings.SaveSettings()
                     ' Runs a message loop with no main form to keep the tray icon and timer alive
                     ' until the Exit menu calls Application.Exit.
@@ -142,12 +143,13 @@ Module mdlStartUp
         Try
 
             ' Fetches only records after the saved last-record date.
-            Dim dt As DataTable = clsDbhBuffer.GetRFIDDataTable(CDate(g_appSettings.LastRFIDRecordDate), g_intSiteID)
+            Dim dt As DataTable = clsDbhBuffer.GetRFIDDataTable(Date.ParseExact(g_appSettings.LastRFIDRecordDate, "dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture), g_intSiteID)
             g_appSettings.LastRFIDRecordCheck = Date.Now.ToString("dd/MM/yyyy HH:mm:ss")
             If dt.Rows.Count > 0 Then
-                ' The new baseline is re-read from the database rather than taken from these rows.
-                Dim dtLatestRFID As Date = clsDbhBuffer.GetLatestRecordDate(g_intSiteID)
-                g_appSettings.LastRFIDRecordDate = dtLatestRFID.ToString("dd/MM/yyyy HH:mm:ss")
+                ' The new baseline is the newest of these rows (the first one), so a read added
+                ' after this fetch is still newer than it and found by the next tick.
+                Dim dtLatestRFID As Date = dt.Rows(0)("Date and Time")
+                g_appSettings.LastRFIDRecordDate = dtLatestRFID.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
 
                 Dim forms As FormCollection = Application.OpenForms
                 ' An open log window is refreshed in place of showing a balloon.
@@ -162,7 +164,10 @@ Module mdlStartUp
             ' was found.
             g_appSettings.SaveSettings()
         Catch ex As Exception
+            ' The timer waits while the message is shown, so errors do not stack up.
+            m_tmrMonitor.Stop()
             MessageBox.Show("RFID Monitoring error: " & ex.Message)
+            m_tmrMonitor.Start()
         End Try
     End Sub
 

@@ -98,17 +98,22 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
-    Public Sub SortedReadsUseTheSortAndRefuseSemicolonsAndQuotes()
+    Public Sub SortedReadsUseTheSortAndRefuseAllButColumnsAndDirections()
         clsDbhBuffer.Insert("BS", "RF-S1", "Reader", "R", "IN", 0D, 0D, New Date(2026, 1, 2), Nothing, Nothing)
         clsDbhBuffer.Insert("BS", "RF-S2", "Reader", "R", "IN", 0D, 0D, New Date(2026, 1, 3), Nothing, Nothing)
         Dim dthSorted = clsDbhBuffer.GetDataTableSort("[BufferCreated] DESC", New SqlParameter("@BufferBatch", "BS"))
         Assert.Equal("RF-S2", dthSorted(0).BufferRFID)
+        Assert.Empty(clsDbhTag.GetDataSetSort("TagSeason DESC, [TagLotNo]", Guid.NewGuid()).Tables("hTag").Rows)
 
         ' Nothing listens on port 1, so only the checks, made before connecting, can give these messages.
         g_strConnectionString = "Data Source=127.0.0.1,1;User ID=sa;Password=x;Connect Timeout=1"
         Assert.Contains("Invalid sort expression", Assert.Throws(Of ApplicationException)(Function() clsDbhBuffer.GetDataTableSort("[BufferCreated]; DELETE FROM hBuffer")).Message)
         Assert.Contains("Invalid sort expression", Assert.Throws(Of ApplicationException)(Function() clsDbhTag.GetDataTableSort("TagLotNo'")).Message)
         Assert.Contains("Invalid ORDER BY clause", Assert.Throws(Of ApplicationException)(Function() clsDbhDevice.GetDataTableLikeSort("DeviceName;", New SqlParameter("@DeviceName", "Gate%"))).Message)
+        ' A further word or an expression is refused too, not sent to the server.
+        Assert.Contains("Invalid sort expression", Assert.Throws(Of ApplicationException)(Function() clsDbhBuffer.GetDataTableSort("[BufferCreated] DESC [BufferRFID]")).Message)
+        Assert.Contains("Invalid sort expression", Assert.Throws(Of ApplicationException)(Function() clsDbhTag.GetDataSetSort("LEN(TagDescription)", Guid.NewGuid())).Message)
+        Assert.Contains("Invalid sort expression", Assert.Throws(Of ApplicationException)(Function() clsDbhTag.GetDataSetLikeSort("LEN(TagDescription)", New SqlParameter("@TagLotNo", "L%"))).Message)
     End Sub
 
     <Fact>

@@ -32,16 +32,19 @@ Public Class ProgramTests
     Public Sub AdminPasswordAcceptsOnlyTheAdminPassword()
         Using frm As New frmAdminPass
             frm.Show()
-            For Each strWrong As String In {"", g_AdminPassword & "x"}
+            For Each strWrong As String In {"", "<ADMIN_PASSWORD>x"}
                 frm.txtPassword.Text = strWrong
                 frm.btnOK.PerformClick()
                 Assert.Equal(DialogResult.None, frm.DialogResult)
                 Assert.Equal("Wrong password! Please try again.", frm.lblMessage.Text)
             Next
-            frm.txtPassword.Text = g_AdminPassword
+            frm.txtPassword.Text = "<ADMIN_PASSWORD>"
             frm.btnOK.PerformClick()
             Assert.Equal(DialogResult.OK, frm.DialogResult)
         End Using
+        ' The built program keeps only the password's hash, not the password as a string.
+        Dim strProgram As String = BitConverter.ToString(File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ValtatiaWelveRel.exe")))
+        Assert.DoesNotContain(BitConverter.ToString(Text.Encoding.Unicode.GetBytes("<ADMIN_PASSWORD>")), strProgram)
     End Sub
 
     <Fact>
@@ -101,7 +104,7 @@ Public Class ProgramTests
     ''' Copies the built program into its own folder with its own settings, starts it with Mono and
     ''' waits until its settings file shows what the test waits for.
     ''' </summary>
-    Private Function RunProgram(ByVal apsStart As clsAppSettings, ByVal fnDone As Func(Of clsAppSettings, Boolean), ByVal actWhileRunning As Action) As clsAppSettings
+    Private Function RunProgram(ByVal apsStart As clsAppSettings, ByVal fnDone As Func(Of clsAppSettings, Boolean), ByVal actWhileRunning As Action, Optional ByVal strLanguage As String = "en_AU.UTF-8") As clsAppSettings
         Dim strFolder As String = Path.Combine(m_sisServer.Folder, "program-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(strFolder, "Images"))
         For Each strFile As String In {"ValtatiaWelveRel.exe", "ValtatiaWelveRel.exe.config", "Infragistics.Win.UltraWinGrid.dll", Path.Combine("Images", "Cyrofen.ico")}
@@ -113,7 +116,7 @@ Public Class ProgramTests
             xsSettings.Serialize(swFile, apsStart)
         End Using
         Dim psiProgram As New ProcessStartInfo("mono", "ValtatiaWelveRel.exe") With {.WorkingDirectory = strFolder, .UseShellExecute = False}
-        psiProgram.EnvironmentVariables("LANG") = "en_AU.UTF-8"
+        psiProgram.EnvironmentVariables("LANG") = strLanguage
         psiProgram.EnvironmentVariables("MONO_IOMAP") = "all"
         Dim intProgramID As Integer = Process.Start(psiProgram).Id
         Try
@@ -150,13 +153,13 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub MonitorTickMovesTheBaselineToANewRead()
+    Public Sub MonitorTickMovesTheBaselineToANewReadInMonthFirstSettings()
         Dim strKey As String = Guid.NewGuid().ToString("N").Substring(0, 8)
         InsertTag("R" & strKey, "L1")
         m_sisServer.InsertRead("M" & strKey, "R" & strKey, New Date(2026, 11, 30, 8, 0, 0), 62)
         Dim apsRead = RunProgram(New clsAppSettings With {.SQLConnectionString = m_sisServer.ConnectionString, .SiteID = 62, .SiteName = "East"},
                                  Function(aps) aps.LastRFIDRecordCheck <> "",
-                                 Sub() m_sisServer.InsertRead("N" & strKey, "R" & strKey, New Date(2026, 11, 30, 9, 0, 0), 62))
+                                 Sub() m_sisServer.InsertRead("N" & strKey, "R" & strKey, New Date(2026, 11, 30, 9, 0, 0), 62), "en_US.UTF-8")
         Assert.Equal("30/11/2026 09:00:00", apsRead.LastRFIDRecordDate)
         Assert.NotEqual("", apsRead.LastRFIDRecordCheck)
     End Sub
