@@ -118,13 +118,16 @@ Public Class ProgramTests
         Dim psiProgram As New ProcessStartInfo("mono", "ValtatiaWelveRel.exe") With {.WorkingDirectory = strFolder, .UseShellExecute = False}
         psiProgram.EnvironmentVariables("LANG") = strLanguage
         psiProgram.EnvironmentVariables("MONO_IOMAP") = "all"
-        Dim intProgramID As Integer = Process.Start(psiProgram).Id
+        Dim pProgram As Process = Process.Start(psiProgram)
         Try
             Dim apsRead As clsAppSettings = apsStart
             Dim dtGiveUp As Date = Date.Now.AddSeconds(40)
             Dim blnActed As Boolean = False
             Do
                 Thread.Sleep(250)
+                ' Mono under Xvfb now and then cannot open the display in a started process, which
+                ' then ends at once; such a start is made again.
+                If pProgram.HasExited AndAlso Not blnActed Then pProgram = Process.Start(psiProgram)
                 Try
                     Using srFile As New StreamReader(strSettings)
                         apsRead = CType(xsSettings.Deserialize(srFile), clsAppSettings)
@@ -139,7 +142,7 @@ Public Class ProgramTests
             Loop Until (blnActed AndAlso fnDone(apsRead)) OrElse Date.Now > dtGiveUp
             Return apsRead
         Finally
-            Process.GetProcessById(intProgramID).Kill()
+            pProgram.Kill()
         End Try
     End Function
 
