@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.Text.RegularExpressions
 
 Partial Friend NotInheritable Class clsDbhBuffer
 

@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.Text.RegularExpressions
 #Region "Structure: clsDbhDevice"
 Partial Friend NotInheritable Class clsDbhDevice
 #Region "Procedure: GetDataTableLikeSort"
