@@ -145,7 +145,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -161,14 +161,14 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 ' Trim strips '@' from both ends, so "@BufferRFID" becomes the column
                 ' "[BufferRFID]". A DBNull value still produces "= @Name". Under ANSI_NULLS that
                 ' matches no rows, so NULL columns cannot be selected through this filter.
-                aList.Add("[" & _
+                lstWhere.Add("[" & _
                           cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                           "] = " & cprCurrent.ParameterName)
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -210,7 +210,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -221,14 +221,14 @@ Partial Friend NotInheritable Class clsDbhBuffer
                         "Parameter name missing leading '@'. Parameter: " & cprCurrent.ParameterName)
                 End If
 
-                aList.Add("[" & _
+                lstWhere.Add("[" & _
                           cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                           "] = " & cprCurrent.ParameterName)
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             ' The clause is checked after the WHERE is built but before anything executes. A
@@ -268,7 +268,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -282,19 +282,19 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 ' The test is on the runtime type of Value, not on SqlDbType. A Guid, Boolean or
                 ' DateTime value, DBNull or Nothing falls through to "=".
                 If TypeOf cprCurrent.Value Is String Then
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] LIKE " & cprCurrent.ParameterName)
                 Else
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] = " & cprCurrent.ParameterName)
                 End If
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -332,7 +332,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -344,19 +344,19 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 End If
 
                 If TypeOf cprCurrent.Value Is String Then
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] LIKE " & cprCurrent.ParameterName)
                 Else
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] = " & cprCurrent.ParameterName)
                 End If
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             ' Validated before concatenation, as in the other sorted overloads.
@@ -549,7 +549,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -560,14 +560,14 @@ Partial Friend NotInheritable Class clsDbhBuffer
                         "Parameter name missing leading '@'. Parameter: " & cprCurrent.ParameterName)
                 End If
 
-                aList.Add("[" & _
+                lstWhere.Add("[" & _
                           cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                           "] = " & cprCurrent.ParameterName)
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -607,7 +607,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -618,14 +618,14 @@ Partial Friend NotInheritable Class clsDbhBuffer
                         "Parameter name missing leading '@'. Parameter: " & cprCurrent.ParameterName)
                 End If
 
-                aList.Add("[" & _
+                lstWhere.Add("[" & _
                           cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                           "] = " & cprCurrent.ParameterName)
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             CheckOrderBy(strOrderBy)
@@ -666,7 +666,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -678,19 +678,19 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 End If
 
                 If TypeOf cprCurrent.Value Is String Then
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] LIKE " & cprCurrent.ParameterName)
                 Else
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] = " & cprCurrent.ParameterName)
                 End If
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             Using cmdSelect As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -728,7 +728,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
         Try
 
-            Dim aList As New List(Of String)
+            Dim lstWhere As New List(Of String)
             Dim strSQL As String = _
                     "SELECT [BufferID], [BufferBatch], [BufferRFID], [BufferReaderName], [BufferReaderCode], [BufferDirection], [BufferLatitude], [BufferLongitude], [BufferCreated], [BufferIsSent], [BufferSentDateTime] FROM [hBuffer]"
 
@@ -740,19 +740,19 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 End If
 
                 If TypeOf cprCurrent.Value Is String Then
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] LIKE " & cprCurrent.ParameterName)
                 Else
-                    aList.Add("[" & _
+                    lstWhere.Add("[" & _
                               cprCurrent.ParameterName.Trim(New Char() {"@"c}) & _
                               "] = " & cprCurrent.ParameterName)
                 End If
 
             Next
 
-            If aList.Count > 0 Then
-                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             CheckOrderBy(strOrderBy)

@@ -184,7 +184,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             Dim strSQL As String
             Dim spParam As SqlParameter
-            Dim arsbuilder As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = _
                "SELECT" & _
@@ -200,12 +200,12 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 ' Each parameter becomes "[Name] = @Name", so the name without '@' must be a
                 ' column of hBuffer. Example: @BufferBatch gives [BufferBatch] = @BufferBatch.
                 ' Trim strips '@' from both ends of the name.
-                arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+                lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
             Next
 
             ' With no parameters there is no WHERE clause and every row is returned; several
             ' parameters are combined with AND.
-            If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
+            If lstWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", lstWhere.ToArray)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 ' AddRange attaches the caller's own parameter objects. A SqlParameter can belong
@@ -235,7 +235,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             Dim strSQL As String
             Dim spParam As SqlParameter
-            Dim arsbuilder As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = _
                "SELECT" & _
@@ -246,10 +246,10 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 If Not spParam.ParameterName.StartsWith("@") Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " & spParam.ParameterName)
                 End If
-                arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+                lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
             Next
 
-            If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
+            If lstWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", lstWhere.ToArray)
 
             ' strOrderBy is appended as SQL text, not as a parameter, once CheckOrderBy has passed
             ' it. It must be a valid ORDER BY list for this SELECT, e.g. "[BufferCreated] DESC".
@@ -281,7 +281,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             Dim strSQL As String
             Dim spParam As SqlParameter
-            Dim arsbuilder As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = _
                "SELECT" & _
@@ -296,13 +296,13 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 ' wildcards; without them the match is exact. Values of other types, including
                 ' DBNull, use =.
                 If TypeOf spParam.Value Is String Then
-                    arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
+                    lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
                 Else
-                    arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+                    lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
                 End If
             Next
 
-            If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
+            If lstWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", lstWhere.ToArray)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 scCmd.Parameters.AddRange(aspParams)
@@ -329,7 +329,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             Dim strSQL As String
             Dim spParam As SqlParameter
-            Dim arsbuilder As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = _
                "SELECT" & _
@@ -341,13 +341,13 @@ Partial Friend NotInheritable Class clsDbhBuffer
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " & spParam.ParameterName)
                 End If
                 If TypeOf spParam.Value Is String Then
-                    arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
+                    lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
                 Else
-                    arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+                    lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
                 End If
             Next
 
-            If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
+            If lstWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", lstWhere.ToArray)
 
             strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
@@ -437,7 +437,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             Dim strSQL As String
             Dim spParam As SqlParameter
-            Dim arsbuilder As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = _
                "SELECT" & _
@@ -448,10 +448,10 @@ Partial Friend NotInheritable Class clsDbhBuffer
                 If Not spParam.ParameterName.StartsWith("@") Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " & spParam.ParameterName)
                 End If
-                arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+                lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
             Next
 
-            If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
+            If lstWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", lstWhere.ToArray)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 scCmd.Parameters.AddRange(aspParams)
@@ -478,7 +478,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
             Dim strSQL As String
             Dim spParam As SqlParameter
-            Dim arsbuilder As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = _
                "SELECT" & _
@@ -490,13 +490,13 @@ Partial Friend NotInheritable Class clsDbhBuffer
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " & spParam.ParameterName)
                 End If
                 If TypeOf spParam.Value Is String Then
-                    arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
+                    lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & spParam.ParameterName)
                 Else
-                    arsbuilder.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
+                    lstWhere.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
                 End If
             Next
 
-            If arsbuilder.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", arsbuilder.ToArray)
+            If lstWhere.Count > 0 Then strSQL &= " WHERE " & String.Join(" AND ", lstWhere.ToArray)
 
             Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                 scCmd.Parameters.AddRange(aspParams)
@@ -606,7 +606,7 @@ Partial Friend NotInheritable Class clsDbhBuffer
 
     Public Shared Function GetLatestRecordDate(intSiteID As Integer) As Date
 
-        Dim dateLastestRecord As Date
+        Dim dateLatestRecord As Date
 
         Try
             Dim strSQL As String
@@ -627,14 +627,14 @@ Partial Friend NotInheritable Class clsDbhBuffer
                     If dbValue IsNot Nothing AndAlso dbValue IsNot DBNull.Value Then
                         ' If the column comes back as a date, CStr formats it with the current
                         ' culture before ParseDate reads it back.
-                        dateLastestRecord = clsMethods.ParseDate(CStr(dbValue)).Value
+                        dateLatestRecord = clsMethods.ParseDate(CStr(dbValue)).Value
                     End If
 
                 End Using
                 cn.Close()
             End Using
 
-            Return dateLastestRecord
+            Return dateLatestRecord
 
         Catch ex As Exception
             Throw New ApplicationException("clsDbhBuffer.GetLatestRecordDate: Error retrieving data from table ""hBuffer"": " & ex.Message, ex)

@@ -74,7 +74,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             ' The abort is caught on its own so that it reaches the caller as a
             ' ThreadAbortException and is not wrapped by the general handler below.
             Throw 'Ignore this error.
@@ -142,7 +142,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataSet: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -181,7 +181,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataSet: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -224,7 +224,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataSet: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -264,7 +264,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetRecord: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -314,7 +314,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetRecord: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -357,7 +357,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetRecord: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -399,7 +399,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataRow: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -451,7 +451,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataRow: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -498,7 +498,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataRow: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -540,7 +540,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataRow: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -578,7 +578,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataTable: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -609,7 +609,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataTable: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -656,7 +656,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataTable: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)
@@ -699,7 +699,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                 End Using
             End Using
 
-        Catch Exp1 As Threading.ThreadAbortException
+        Catch exThreadAbort As Threading.ThreadAbortException
             Throw 'Ignore this error.
         Catch Exp As Exception
             Throw New System.ApplicationException("clsDbhDevice.GetDataTable: Error retrieving data from table ""hDevice"": " & Exp.Message, Exp)

@@ -16,7 +16,7 @@ Partial Friend NotInheritable Class clsDbhDevice
          Try
             Dim strSQL As String
             Dim dcpParam As SqlParameter
-            Dim loColumns As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -27,15 +27,15 @@ Partial Friend NotInheritable Class clsDbhDevice
                If Not dcpParam.ParameterName.StartsWith("@") Then
                   Throw New System.ApplicationException("Parameter name missing leading '@'. Parameter: " & dcpParam.ParameterName)
                Else
-                  loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                  lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                End If
             Next
 
             ' With no parameters there is no WHERE, so the whole table is read and only its first
             ' row is kept.
-            If loColumns.Count > 0 Then
+            If lstWhere.Count > 0 Then
                ' Filters are joined with AND, so a row must match every parameter.
-               strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+               strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
             End If
 
             Using scmCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
@@ -74,7 +74,7 @@ Partial Friend NotInheritable Class clsDbhDevice
             Try
                Dim strSQL As String
                Dim dcpParam As SqlParameter
-               Dim loColumns As New List(Of String)
+               Dim lstWhere As New List(Of String)
 
                strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -88,15 +88,15 @@ Partial Friend NotInheritable Class clsDbhDevice
                      If TypeOf (dcpParam.Value) Is String Then
                         ' For example "@DeviceName" holding "Gate%" gives "[DeviceName] LIKE
                         ' @DeviceName" and matches names starting with Gate.
-                        loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & dcpParam.ParameterName)
+                        lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & dcpParam.ParameterName)
                      Else
-                        loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                        lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                      End If
                   End If
                Next
 
-               If loColumns.Count > 0 Then
-                  strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+               If lstWhere.Count > 0 Then
+                  strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                End If
 
                Using scmCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
@@ -218,7 +218,7 @@ Partial Friend NotInheritable Class clsDbhDevice
          Try
             Dim strSQL As String
             Dim dcpParam As SqlParameter
-            Dim loColumns As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -226,12 +226,12 @@ Partial Friend NotInheritable Class clsDbhDevice
                If Not dcpParam.ParameterName.StartsWith("@") Then
                   Throw New System.ApplicationException("Parameter name missing leading '@'. Parameter: " & dcpParam.ParameterName)
                Else
-                  loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                  lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                End If
             Next
 
-            If loColumns.Count > 0 Then
-               strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+            If lstWhere.Count > 0 Then
+               strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
             End If
 
             Using scmCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
@@ -259,7 +259,7 @@ Partial Friend NotInheritable Class clsDbhDevice
             Try
                Dim strSQL As String
                Dim dcpParam As SqlParameter
-               Dim loColumns As New List(Of String)
+               Dim lstWhere As New List(Of String)
 
                strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -269,12 +269,12 @@ Partial Friend NotInheritable Class clsDbhDevice
                   Else
                      ' The column names come only from the parameter names, so each name must
                      ' match a column of [hDevice].
-                     loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                     lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                   End If
                Next
 
-               If loColumns.Count > 0 Then
-                  strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+               If lstWhere.Count > 0 Then
+                  strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                End If
 
                ' ORDER BY must follow the WHERE clause, so it is appended only after the filters.
@@ -303,7 +303,7 @@ Partial Friend NotInheritable Class clsDbhDevice
          Try
             Dim strSQL As String
             Dim dcpParam As SqlParameter
-            Dim loColumns As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -313,15 +313,15 @@ Partial Friend NotInheritable Class clsDbhDevice
                Else
                   ' As in GetDataRowLike, strings match with LIKE and all other values with =.
                   If TypeOf (dcpParam.Value) Is String Then
-                     loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & dcpParam.ParameterName)
+                     lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & dcpParam.ParameterName)
                   Else
-                     loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                     lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                   End If
                End If
             Next
 
-            If loColumns.Count > 0 Then
-               strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+            If lstWhere.Count > 0 Then
+               strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
             End If
 
             Using scmCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
@@ -348,7 +348,7 @@ Partial Friend NotInheritable Class clsDbhDevice
             Try
                Dim strSQL As String
                Dim dcpParam As SqlParameter
-               Dim loColumns As New List(Of String)
+               Dim lstWhere As New List(Of String)
 
                strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -359,15 +359,15 @@ Partial Friend NotInheritable Class clsDbhDevice
                      If TypeOf (dcpParam.Value) Is String Then
                         ' String values match by pattern while other values must be equal, and the
                         ' results are sorted afterwards.
-                        loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & dcpParam.ParameterName)
+                        lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] LIKE " & dcpParam.ParameterName)
                      Else
-                        loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                        lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                      End If
                   End If
                Next
 
-               If loColumns.Count > 0 Then
-                  strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+               If lstWhere.Count > 0 Then
+                  strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                End If
 
                ' The sort is appended after the WHERE clause, as SQL requires.
@@ -450,7 +450,7 @@ Partial Friend NotInheritable Class clsDbhDevice
 
       ' Get all
       Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection) As clsDshDevice
-         Dim dhsDataSet As clsDshDevice
+         Dim dshDataSet As clsDshDevice
 
          Try
             Dim strSQL As String
@@ -459,10 +459,10 @@ Partial Friend NotInheritable Class clsDbhDevice
 
             Using scmCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
                Using sdaAdapter As New System.Data.SqlClient.SqlDataAdapter(scmCommand)
-                  dhsDataSet = New clsDshDevice()
+                  dshDataSet = New clsDshDevice()
                   ' With no table mapping, Fill loads the rows into the data set's table named
                   ' hDevice and creates that table if the data set has none.
-                  sdaAdapter.Fill(dhsDataSet, "hDevice")
+                  sdaAdapter.Fill(dshDataSet, "hDevice")
                End Using
             End Using
          Catch exError As System.Threading.ThreadAbortException
@@ -471,11 +471,11 @@ Partial Friend NotInheritable Class clsDbhDevice
             Throw New System.ApplicationException("clsDbhDevice.GetDataSet: Error retrieving data from table ""hDevice"": " & exError.Message, exError)
          End Try
 
-         Return dhsDataSet
+         Return dshDataSet
       End Function
 
          Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDshDevice
-            Dim dhsDataSet As clsDshDevice
+            Dim dshDataSet As clsDshDevice
 
             Try
                Dim strSQL As String
@@ -484,8 +484,8 @@ Partial Friend NotInheritable Class clsDbhDevice
 
                Using scmCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
                   Using sdaAdapter As New System.Data.SqlClient.SqlDataAdapter(scmCommand)
-                     dhsDataSet = New clsDshDevice()
-                     sdaAdapter.Fill(dhsDataSet, "hDevice")
+                     dshDataSet = New clsDshDevice()
+                     sdaAdapter.Fill(dshDataSet, "hDevice")
                   End Using
                End Using
             Catch exError As System.Threading.ThreadAbortException
@@ -494,17 +494,17 @@ Partial Friend NotInheritable Class clsDbhDevice
                Throw New System.ApplicationException("clsDbhDevice.GetDataSet: Error retrieving data from table ""hDevice"": " & exError.Message, exError)
             End Try
 
-            Return dhsDataSet
+            Return dshDataSet
          End Function
 
       ' Get all using search parameters
       Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As System.Data.SqlClient.SqlParameter()) As clsDshDevice
-         Dim dhsDataSet As clsDshDevice
+         Dim dshDataSet As clsDshDevice
 
          Try
             Dim strSQL As String
             Dim dcpParam As SqlParameter
-            Dim loColumns As New List(Of String)
+            Dim lstWhere As New List(Of String)
 
             strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -512,22 +512,22 @@ Partial Friend NotInheritable Class clsDbhDevice
                If Not dcpParam.ParameterName.StartsWith("@") Then
                   Throw New System.ApplicationException("Parameter name missing leading '@'. Parameter: " & dcpParam.ParameterName)
                Else
-                  loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                  lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                End If
             Next
 
-            If loColumns.Count > 0 Then
-               strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+            If lstWhere.Count > 0 Then
+               strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
             End If
 
             Using scmCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
                scmCommand.Parameters.AddRange(aspParams)
 
                Using sdaAdapter As New System.Data.SqlClient.SqlDataAdapter(scmCommand)
-                  dhsDataSet = New clsDshDevice()
+                  dshDataSet = New clsDshDevice()
                   ' The same table name as in the other data set methods, so filtered rows land in
                   ' the same table.
-                  sdaAdapter.Fill(dhsDataSet, "hDevice")
+                  sdaAdapter.Fill(dshDataSet, "hDevice")
                End Using
             End Using
          Catch exError As System.Threading.ThreadAbortException
@@ -536,16 +536,16 @@ Partial Friend NotInheritable Class clsDbhDevice
             Throw New System.ApplicationException("clsDbhDevice.GetDataSet: Error retrieving data from table ""hDevice"": " & exError.Message, exError)
          End Try
 
-         Return dhsDataSet
+         Return dshDataSet
       End Function
 
          Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As System.Data.SqlClient.SqlParameter()) As clsDshDevice
-            Dim dhsDataSet As clsDshDevice
+            Dim dshDataSet As clsDshDevice
 
             Try
                Dim strSQL As String
                Dim dcpParam As SqlParameter
-               Dim loColumns As New List(Of String)
+               Dim lstWhere As New List(Of String)
 
                strSQL = "SELECT [DeviceID], [DeviceName], [DeviceIPAddress], [DeviceCode], [DeviceMACAddress], [DeviceUserName], [DevicePassword], [DeviceLocation], [DeviceIsIn], [DeviceCreated], [DeviceIsActive], [DeviceIsNew], [DevicePEPortEntry], [DevicePEPortExit] FROM [hDevice]"
 
@@ -555,12 +555,12 @@ Partial Friend NotInheritable Class clsDbhDevice
                   If Not dcpParam.ParameterName.StartsWith("@") Then
                      Throw New System.ApplicationException("Parameter name missing leading '@'. Parameter: " & dcpParam.ParameterName)
                   Else
-                     loColumns.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
+                     lstWhere.Add("[" & dcpParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & dcpParam.ParameterName)
                   End If
                Next
 
-               If loColumns.Count > 0 Then
-                  strSQL &= " WHERE " & Join(loColumns.ToArray(), " AND ")
+               If lstWhere.Count > 0 Then
+                  strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                End If
 
                strSQL &= " ORDER BY " & CheckOrderByClause(strOrderBy)
@@ -569,10 +569,10 @@ Partial Friend NotInheritable Class clsDbhDevice
                   scmCommand.Parameters.AddRange(aspParams)
 
                   Using sdaAdapter As New System.Data.SqlClient.SqlDataAdapter(scmCommand)
-                     dhsDataSet = New clsDshDevice()
+                     dshDataSet = New clsDshDevice()
                      ' Filters and sort are applied by the server before Fill loads the hDevice
                      ' table.
-                     sdaAdapter.Fill(dhsDataSet, "hDevice")
+                     sdaAdapter.Fill(dshDataSet, "hDevice")
                   End Using
                End Using
             Catch exError As System.Threading.ThreadAbortException
@@ -581,7 +581,7 @@ Partial Friend NotInheritable Class clsDbhDevice
                Throw New System.ApplicationException("clsDbhDevice.GetDataSet: Error retrieving data from table ""hDevice"": " & exError.Message, exError)
             End Try
 
-            Return dhsDataSet
+            Return dshDataSet
          End Function
 
     #End Region

@@ -69,7 +69,7 @@ Partial Friend NotInheritable Class clsDbhDevice
         Private m_dcDevicePEPortExit As DataColumn
 #End Region
 
-#Region " Construtors "
+#Region " Constructors "
 
         Public Sub New()
             MyBase.New()

@@ -24,7 +24,7 @@ Partial Friend NotInheritable Class clsDbhTag
       Try
 
          '   SQL injection safety
-         Dim lstrclmns As New List(Of String)
+         Dim lstWhere As New List(Of String)
          ' The same column list is repeated in every query in this class, so a column change has
          ' to be made in each one.
          Dim strSQL As String =
@@ -44,16 +44,16 @@ Partial Friend NotInheritable Class clsDbhTag
             ' wildcards; without them it behaves as an equality test. Every other value type,
             ' DBNull included, is matched with '='.
             If TypeOf prm.Value Is String Then
-               lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] LIKE " & prm.ParameterName)
+               lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] LIKE " & prm.ParameterName)
             Else
-               lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
+               lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
             End If
          Next
          ' No parameters means no WHERE clause, so every row is returned. Conditions are joined
          ' with AND, so a row must satisfy all of them. "@TagSeason" and "@TagLotNo" give "WHERE
          ' [TagSeason] LIKE @TagSeason AND [TagLotNo] = @TagLotNo" when only the first value is a
          ' String.
-         If lstrclmns.Count > 0 Then strSQL &= " WHERE " & Join(lstrclmns.ToArray, " AND ")
+         If lstWhere.Count > 0 Then strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
          ' ORDER BY text cannot be sent as a parameter and is appended as-is, so it must be
          ' validated before the concatenation below.
          ValidateOrderBy(strOrderBy)
@@ -249,7 +249,7 @@ Partial Friend NotInheritable Class clsDbhTag
 
       Try
          '   SQL injection safety
-         Dim lstrclmns As New List(Of String)
+         Dim lstWhere As New List(Of String)
 
          Dim strSQL As String = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], [TagTestModel], " &
                                 "[TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], [TagSubAreaNo], [TagGroupNo], " &
@@ -266,9 +266,9 @@ Partial Friend NotInheritable Class clsDbhTag
             If prm.ParameterName.StartsWith("@") = False Then Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " & prm.ParameterName)
             ' Unlike the Like variants, every value here is compared with '=', so '%' and '_' in a
             ' String value are matched literally.
-            lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
+            lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
          Next
-         If lstrclmns.Count > 0 Then strSQL &= " WHERE " & Join(lstrclmns.ToArray, " AND ")
+         If lstWhere.Count > 0 Then strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 
          Using scmSelectSql As New SqlCommand(strSQL, scConnection)
 
@@ -304,7 +304,7 @@ Partial Friend NotInheritable Class clsDbhTag
 
       Try
          '   SQL injection safety
-         Dim lstrclmns As New List(Of String)
+         Dim lstWhere As New List(Of String)
 
          Dim strSQL As String = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], [TagTestModel], " &
                                 "[TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], [TagSubAreaNo], [TagGroupNo], " &
@@ -319,12 +319,12 @@ Partial Friend NotInheritable Class clsDbhTag
             If prm.ParameterName.StartsWith("@") = False Then Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " & prm.ParameterName)
             ' String values get LIKE, so the caller controls wildcards. Other values get '='.
             If TypeOf prm.Value Is String Then
-               lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] LIKE " & prm.ParameterName)
+               lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] LIKE " & prm.ParameterName)
             Else
-               lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
+               lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
             End If
          Next
-         If lstrclmns.Count > 0 Then strSQL &= " WHERE " & Join(lstrclmns.ToArray, " AND ")
+         If lstWhere.Count > 0 Then strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 
          Using scmSelectSql As New SqlCommand(strSQL, scConnection)
 
@@ -420,7 +420,7 @@ Partial Friend NotInheritable Class clsDbhTag
 
       Try
          '   SQL injection safety
-         Dim lstrclmns As New List(Of String)
+         Dim lstWhere As New List(Of String)
 
          Dim strSQL As String = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], [TagTestModel], " &
                                 "[TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], [TagSubAreaNo], [TagGroupNo], " &
@@ -435,9 +435,9 @@ Partial Friend NotInheritable Class clsDbhTag
          ' String values.
          For Each prm In aspParams
             If prm.ParameterName.StartsWith("@") = False Then Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " & prm.ParameterName)
-            lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
+            lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
          Next
-         If lstrclmns.Count > 0 Then strSQL &= " WHERE " & Join(lstrclmns.ToArray, " AND ")
+         If lstWhere.Count > 0 Then strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 
          Using scmSelectSql As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -484,7 +484,7 @@ Partial Friend NotInheritable Class clsDbhTag
 
       Try
          '   SQL injection safety
-         Dim lstrclmns As New List(Of String)
+         Dim lstWhere As New List(Of String)
 
          Dim strSQL As String = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], [TagTestModel], " &
                                 "[TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], [TagSubAreaNo], [TagGroupNo], " &
@@ -500,12 +500,12 @@ Partial Friend NotInheritable Class clsDbhTag
             ' String values get LIKE and other values get '='. Only the first matching row is
             ' kept.
             If TypeOf prm.Value Is String Then
-               lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] LIKE " & prm.ParameterName)
+               lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] LIKE " & prm.ParameterName)
             Else
-               lstrclmns.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
+               lstWhere.Add("[" & prm.ParameterName.Trim("@"c) & "] = " & prm.ParameterName)
             End If
          Next
-         If lstrclmns.Count > 0 Then strSQL &= " WHERE " & Join(lstrclmns.ToArray, " AND ")
+         If lstWhere.Count > 0 Then strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 
          ' The transaction is required by SqlClient whenever the connection has a pending local
          ' transaction.

@@ -12,15 +12,15 @@ Partial Friend NotInheritable Class clsDbhTag
         ' Returns every hTag row, sorted by strOrderBy. That text goes into the query exactly as
         ' given, so it must be a valid ORDER BY list of hTag columns, such as "[TagSeason],
         ' [TagLotNo] DESC". Otherwise CheckOrderBy rejects it.
-        Dim sSQL_ As String
-        Dim dtData_ As clsDthTag
+        Dim sSQL As String
+        Dim dtData As clsDthTag
 
         ' Any failure, including a bad strOrderBy or a closed server, reaches the caller as an
         ' ApplicationException whose InnerException holds the original error. A
         ' ThreadAbortException is rethrown unwrapped.
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -36,33 +36,33 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' Fill opens the connection if it is closed and closes it again afterwards. A
                 ' connection that was already open is left open, so the caller owns its lifetime.
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dtData_ = New clsDthTag
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dtData = New clsDthTag
                     ' When no rows match, the table comes back empty, not Nothing.
-                    sdaDataAdapter_.Fill(dtData_)
+                    sdaDataAdapter.Fill(dtData)
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataTable: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
         ' This line is reached only after Fill succeeds, because every failure path throws.
-        Return dtData_
+        Return dtData
     End Function
 
     '''<summary>
@@ -76,14 +76,14 @@ Partial Friend NotInheritable Class clsDbhTag
         ' Each parameter becomes one equality test on the column of the same name, and all tests
         ' are joined with AND. With no parameters there is no WHERE clause, so every row is
         ' returned.
-        Dim sSQL_ As String
-        Dim spParameter_ As SqlClient.SqlParameter
-        Dim dtData_ As clsDthTag
-        Dim lstWhere_ As New List(Of String)
+        Dim sSQL As String
+        Dim spParameter As SqlClient.SqlParameter
+        Dim dtData As clsDthTag
+        Dim lstWhere As New List(Of String)
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -94,26 +94,26 @@ Partial Friend NotInheritable Class clsDbhTag
                     "FROM [hTag]"
 
             ' Add any parameters used as part of the WHERE() clause.
-            For Each spParameter_ In aspParams
+            For Each spParameter In aspParams
                 ' The parameter name serves as both the column name and the placeholder, so it
                 ' must start with '@'. Without it, "TagSeason" would give "[TagSeason] =
                 ' TagSeason", which compares the column with itself. The check runs before any SQL
                 ' is sent.
-                If spParameter_.ParameterName.StartsWith("@") = False Then
+                If spParameter.ParameterName.StartsWith("@") = False Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " _
-                                                   & spParameter_.ParameterName)
+                                                   & spParameter.ParameterName)
                 End If
                 ' Trimming the '@' gives the column name, so "@TagLotNo" adds "[TagLotNo] =
                 ' @TagLotNo". The text after the '@' must be an existing hTag column. A DBNull
                 ' value gives "= NULL", which matches no rows under the default ANSI_NULLS
                 ' setting.
-                lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] = " & spParameter_.ParameterName)
+                lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
             Next
             ' Append the WHERE to the SQL Statement
-            If lstWhere_.Count > 0 Then
+            If lstWhere.Count > 0 Then
                 ' For example, @TagSeason and @TagLotNo give " WHERE [TagSeason] = @TagSeason AND
                 ' [TagLotNo] = @TagLotNo".
-                sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
+                sSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             ' retrieve the records.
@@ -121,36 +121,36 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' These parameters supply the values for the placeholders built above. A
                 ' SqlParameter can belong to only one command's collection, and disposing the
                 ' command does not remove it. Passing the same SqlParameter objects to a later
                 ' call therefore throws when they are added again.
-                scmCommand_.Parameters.AddRange(aspParams)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dtData_ = New clsDthTag
+                scmCommand.Parameters.AddRange(aspParams)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dtData = New clsDthTag
                     ' Rows are added to a new, empty clsDthTag, so nothing from an earlier call
                     ' carries over.
-                    sdaDataAdapter_.Fill(dtData_)
+                    sdaDataAdapter.Fill(dtData)
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataTable: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dtData_
+        Return dtData
     End Function
 
     '''<summary>
@@ -164,14 +164,14 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' This applies the same equality filter as GetDataTable with parameters, then sorts the
         ' result by strOrderBy.
-        Dim sSQL_ As String
-        Dim spParameter_ As SqlClient.SqlParameter
-        Dim dtData_ As clsDthTag
-        Dim lstWhere_ As New List(Of String)
+        Dim sSQL As String
+        Dim spParameter As SqlClient.SqlParameter
+        Dim dtData As clsDthTag
+        Dim lstWhere As New List(Of String)
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -182,54 +182,54 @@ Partial Friend NotInheritable Class clsDbhTag
                     "FROM [hTag]"
 
             ' Add any parameters used as part of the WHERE() clause.
-            For Each spParameter_ In aspParams
-                If spParameter_.ParameterName.StartsWith("@") = False Then
+            For Each spParameter In aspParams
+                If spParameter.ParameterName.StartsWith("@") = False Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " _
-                                                   & spParameter_.ParameterName)
+                                                   & spParameter.ParameterName)
                 End If
-                lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] = " & spParameter_.ParameterName)
+                lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
             Next
             ' Append the WHERE to the SQL Statement
-            If lstWhere_.Count > 0 Then
+            If lstWhere.Count > 0 Then
                 ' SQL requires the WHERE clause before the ORDER BY, so strOrderBy is appended
                 ' after it. The order text is inserted as written and must be a valid column list
                 ' for hTag.
-                sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
+                sSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
             ' Append the ORDER BY to the SQL Statement
-            sSQL_ &= " ORDER BY " & CheckOrderBy(strOrderBy)
+            sSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' The same parameter objects are used here, so they cannot already belong to
                 ' another command.
-                scmCommand_.Parameters.AddRange(aspParams)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dtData_ = New clsDthTag
-                    sdaDataAdapter_.Fill(dtData_)
+                scmCommand.Parameters.AddRange(aspParams)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dtData = New clsDthTag
+                    sdaDataAdapter.Fill(dtData)
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataTable: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dtData_
+        Return dtData
     End Function
 
     '''<summary>
@@ -244,14 +244,14 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' String values are compared with LIKE, so the caller supplies the wildcards. Any other
         ' value type is compared with "=". With no parameters, every row is returned.
-        Dim sSQL_ As String
-        Dim spParameter_ As SqlClient.SqlParameter
-        Dim dtData_ As clsDthTag
-        Dim lstWhere_ As New List(Of String)
+        Dim sSQL As String
+        Dim spParameter As SqlClient.SqlParameter
+        Dim dtData As clsDthTag
+        Dim lstWhere As New List(Of String)
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -262,27 +262,27 @@ Partial Friend NotInheritable Class clsDbhTag
                     "FROM [hTag]"
 
             ' Add any parameters used as part of the WHERE() clause.
-            For Each spParameter_ In aspParams
-                If spParameter_.ParameterName.StartsWith("@") = False Then
+            For Each spParameter In aspParams
+                If spParameter.ParameterName.StartsWith("@") = False Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " _
-                                                   & spParameter_.ParameterName)
+                                                   & spParameter.ParameterName)
                 End If
                 ' The test looks at the runtime type of Value, not at SqlDbType. A Nothing or
                 ' DBNull value is not a String, so it falls through to "=".
-                If TypeOf spParameter_.Value Is String Then
+                If TypeOf spParameter.Value Is String Then
                     ' For example, "AB%" for @TagLotNo gives "[TagLotNo] LIKE @TagLotNo" and
                     ' matches lots starting with AB. A value without % or _ behaves like equality.
                     ' A literal %, _ or [ in the value is read as a pattern character unless it is
                     ' bracketed, as in "[_]".
-                    lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] LIKE " & spParameter_.ParameterName)
+                    lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] LIKE " & spParameter.ParameterName)
                 Else
                     ' Numbers, dates, Guids and Booleans are matched exactly.
-                    lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] = " & spParameter_.ParameterName)
+                    lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
                 End If
             Next
             ' Append the WHERE to the SQL Statement
-            If lstWhere_.Count > 0 Then
-                sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                sSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             ' retrieve the records.
@@ -290,32 +290,32 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' The parameters must not already belong to another command's collection, or
                 ' adding them throws.
-                scmCommand_.Parameters.AddRange(aspParams)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dtData_ = New clsDthTag
-                    sdaDataAdapter_.Fill(dtData_)
+                scmCommand.Parameters.AddRange(aspParams)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dtData = New clsDthTag
+                    sdaDataAdapter.Fill(dtData)
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataTable: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dtData_
+        Return dtData
     End Function
 
     '''<summary>
@@ -331,14 +331,14 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' This builds the same LIKE/equality filter as GetDataTableLike, then sorts the result by
         ' strOrderBy.
-        Dim sSQL_ As String
-        Dim spParameter_ As SqlClient.SqlParameter
-        Dim dtData_ As clsDthTag
-        Dim lstWhere_ As New List(Of String)
+        Dim sSQL As String
+        Dim spParameter As SqlClient.SqlParameter
+        Dim dtData As clsDthTag
+        Dim lstWhere As New List(Of String)
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -349,59 +349,59 @@ Partial Friend NotInheritable Class clsDbhTag
                     "FROM [hTag]"
 
             ' Add any parameters used as part of the WHERE() clause.
-            For Each spParameter_ In aspParams
-                If spParameter_.ParameterName.StartsWith("@") = False Then
+            For Each spParameter In aspParams
+                If spParameter.ParameterName.StartsWith("@") = False Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " _
-                                                   & spParameter_.ParameterName)
+                                                   & spParameter.ParameterName)
                 End If
                 ' Only a String value gets LIKE. Passing the same text as another type, such as a
                 ' char array, changes the comparison to "=".
-                If TypeOf spParameter_.Value Is String Then
-                    lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] LIKE " & spParameter_.ParameterName)
+                If TypeOf spParameter.Value Is String Then
+                    lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] LIKE " & spParameter.ParameterName)
                 Else
-                    lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] = " & spParameter_.ParameterName)
+                    lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
                 End If
             Next
             ' Append the WHERE to the SQL Statement
-            If lstWhere_.Count > 0 Then
+            If lstWhere.Count > 0 Then
                 ' The WHERE clause must come before the ORDER BY that is appended next, and
                 ' strOrderBy is inserted verbatim.
-                sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
+                sSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
             ' Append the ORDER BY to the SQL Statement
-            sSQL_ &= " ORDER BY " & CheckOrderBy(strOrderBy)
+            sSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' The parameter objects stay attached to this command's collection after the call
                 ' returns.
-                scmCommand_.Parameters.AddRange(aspParams)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dtData_ = New clsDthTag
-                    sdaDataAdapter_.Fill(dtData_)
+                scmCommand.Parameters.AddRange(aspParams)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dtData = New clsDthTag
+                    sdaDataAdapter.Fill(dtData)
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataTable: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dtData_
+        Return dtData
     End Function
 
     '''<summary>
@@ -414,12 +414,12 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' TagID is the key, so the table holds at most one row. It is empty when the ID is not
         ' present.
-        Dim sSQL_ As String
-        Dim dtData_ As clsDthTag
+        Dim sSQL As String
+        Dim dtData As clsDthTag
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -435,32 +435,32 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' AddWithValue infers uniqueidentifier from the Guid, so the value is sent typed
                 ' and no string formatting of the ID is involved.
-                scmCommand_.Parameters.AddWithValue("@TagID", guidTagID)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dtData_ = New clsDthTag
-                    sdaDataAdapter_.Fill(dtData_)
+                scmCommand.Parameters.AddWithValue("@TagID", guidTagID)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dtData = New clsDthTag
+                    sdaDataAdapter.Fill(dtData)
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataTable: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dtData_
+        Return dtData
     End Function
 
     '''<summary>
@@ -474,12 +474,12 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' strOrderBy is still compiled into the query, so it must be a valid column list even
         ' though at most one row can come back.
-        Dim sSQL_ As String
-        Dim dtData_ As clsDthTag
+        Dim sSQL As String
+        Dim dtData As clsDthTag
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -496,31 +496,31 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' The Guid is sent as a typed uniqueidentifier value.
-                scmCommand_.Parameters.AddWithValue("@TagID", guidTagID)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dtData_ = New clsDthTag
-                    sdaDataAdapter_.Fill(dtData_)
+                scmCommand.Parameters.AddWithValue("@TagID", guidTagID)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dtData = New clsDthTag
+                    sdaDataAdapter.Fill(dtData)
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataTable: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dtData_
+        Return dtData
     End Function
 
 #End Region
@@ -534,12 +534,12 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' Returns every hTag row. Without an ORDER BY, the server does not guarantee the row
         ' order.
-        Dim sSQL_ As String
-        Dim dsData_ As clsDshTag
+        Dim sSQL As String
+        Dim dsData As clsDshTag
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -554,35 +554,35 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' As with the table methods, Fill opens and closes a closed connection and leaves
                 ' an open one open.
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dsData_ = New clsDshTag
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dsData = New clsDshTag
                     ' Rows are loaded into the DataSet table named "hTag". If the typed dataset
                     ' has no table with that name, Fill creates a new untyped one instead of
                     ' filling the typed table.
-                    sdaDataAdapter_.Fill(dsData_, "hTag")
+                    sdaDataAdapter.Fill(dsData, "hTag")
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataSet: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
         ' This line is reached only after Fill succeeds, so the result is never Nothing here.
-        Return dsData_
+        Return dsData
     End Function
 
     '''<summary>
@@ -594,12 +594,12 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' Returns every hTag row sorted by strOrderBy. The order text is inserted as written and
         ' must name hTag columns.
-        Dim sSQL_ As String
-        Dim dsData_ As clsDshTag
+        Dim sSQL As String
+        Dim dsData As clsDshTag
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -615,31 +615,31 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dsData_ = New clsDshTag
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dsData = New clsDshTag
                     ' The table name "hTag" must match the typed table inside clsDshTag for the
                     ' rows to land there.
-                    sdaDataAdapter_.Fill(dsData_, "hTag")
+                    sdaDataAdapter.Fill(dsData, "hTag")
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataSet: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dsData_
+        Return dsData
     End Function
 
     '''<summary>
@@ -652,14 +652,14 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' This is the DataSet form of the equality filter: one "=" test per parameter, joined with
         ' AND. With no parameters, every row is returned.
-        Dim sSQL_ As String
-        Dim spParameter_ As SqlClient.SqlParameter
-        Dim dsData_ As clsDshTag
-        Dim lstWhere_ As New List(Of String)
+        Dim sSQL As String
+        Dim spParameter As SqlClient.SqlParameter
+        Dim dsData As clsDshTag
+        Dim lstWhere As New List(Of String)
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -670,20 +670,20 @@ Partial Friend NotInheritable Class clsDbhTag
                     "FROM [hTag]"
 
             ' Add any parameters used as part of the WHERE() clause.
-            For Each spParameter_ In aspParams
+            For Each spParameter In aspParams
                 ' Without the '@', the generated placeholder would be read as a column name rather
                 ' than a parameter.
-                If spParameter_.ParameterName.StartsWith("@") = False Then
+                If spParameter.ParameterName.StartsWith("@") = False Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " _
-                                                   & spParameter_.ParameterName)
+                                                   & spParameter.ParameterName)
                 End If
                 ' For example, "@TagGrowerNo" becomes "[TagGrowerNo] = @TagGrowerNo". The name
                 ' after the '@' must be an hTag column.
-                lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] = " & spParameter_.ParameterName)
+                lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
             Next
             ' Append the WHERE to the SQL Statement
-            If lstWhere_.Count > 0 Then
-                sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                sSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             ' retrieve the records.
@@ -691,33 +691,33 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' Each SqlParameter can belong to only one command, so the caller needs new
                 ' parameter objects for every call.
-                scmCommand_.Parameters.AddRange(aspParams)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dsData_ = New clsDshTag
+                scmCommand.Parameters.AddRange(aspParams)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dsData = New clsDshTag
                     ' The filtered rows go into the "hTag" table of a new clsDshTag.
-                    sdaDataAdapter_.Fill(dsData_, "hTag")
+                    sdaDataAdapter.Fill(dsData, "hTag")
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataSet: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dsData_
+        Return dsData
     End Function
 
     '''<summary>
@@ -730,14 +730,14 @@ Partial Friend NotInheritable Class clsDbhTag
                                          ) As clsDshTag
 
         ' This applies the equality filter first, then sorts the result by strOrderBy.
-        Dim sSQL_ As String
-        Dim spParameter_ As SqlClient.SqlParameter
-        Dim dsData_ As clsDshTag
-        Dim lstWhere_ As New List(Of String)
+        Dim sSQL As String
+        Dim spParameter As SqlClient.SqlParameter
+        Dim dsData As clsDshTag
+        Dim lstWhere As New List(Of String)
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -748,54 +748,54 @@ Partial Friend NotInheritable Class clsDbhTag
                     "FROM [hTag]"
 
             ' Add any parameters used as part of the WHERE() clause.
-            For Each spParameter_ In aspParams
+            For Each spParameter In aspParams
                 ' This check runs before the SQL text is built, so a bad name fails without
                 ' contacting the server.
-                If spParameter_.ParameterName.StartsWith("@") = False Then
+                If spParameter.ParameterName.StartsWith("@") = False Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " _
-                                                   & spParameter_.ParameterName)
+                                                   & spParameter.ParameterName)
                 End If
-                lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] = " & spParameter_.ParameterName)
+                lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
             Next
             ' Append the WHERE to the SQL Statement
-            If lstWhere_.Count > 0 Then
+            If lstWhere.Count > 0 Then
                 ' The ORDER BY text is appended after this WHERE clause, and both become one
                 ' statement.
-                sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
+                sSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
             ' Append the ORDER BY to the SQL Statement
-            sSQL_ &= " ORDER BY " & CheckOrderBy(strOrderBy)
+            sSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
             ' retrieve the records.
             ' This code uses a "using" block for disposing of object in a 
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' The parameters must not already be attached to another command.
-                scmCommand_.Parameters.AddRange(aspParams)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dsData_ = New clsDshTag
-                    sdaDataAdapter_.Fill(dsData_, "hTag")
+                scmCommand.Parameters.AddRange(aspParams)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dsData = New clsDshTag
+                    sdaDataAdapter.Fill(dsData, "hTag")
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataSet: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dsData_
+        Return dsData
     End Function
 
     '''<summary>
@@ -810,14 +810,14 @@ Partial Friend NotInheritable Class clsDbhTag
 
         ' This is the DataSet form of the LIKE filter. String values use LIKE with caller-supplied
         ' wildcards, other types use "=", and all conditions are joined with AND.
-        Dim sSQL_ As String
-        Dim spParameter_ As SqlClient.SqlParameter
-        Dim dsData_ As clsDshTag
-        Dim lstWhere_ As New List(Of String)
+        Dim sSQL As String
+        Dim spParameter As SqlClient.SqlParameter
+        Dim dsData As clsDshTag
+        Dim lstWhere As New List(Of String)
 
         Try
             ' Create a basic SELECT query.
-            sSQL_ = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
+            sSQL = "SELECT [TagID], [TagTagNo], [TagRFiD], [TagARGTReferenceNo], [TagLocationCode], " & _
                     "[TagTestModel], [TagPaddockNo], [TagSeason], [TagLotNo], [TagLevel], " & _
                     "[TagSubAreaNo], [TagGroupNo], [TagBaleNo], [TagNoofBales], [TagNoofCores], " & _
                     "[TagTotalCoreWgt], [TagNoofBaleTags], [TagNoofTestLabels], [TagCancelled], [TagTestResult], " & _
@@ -828,24 +828,24 @@ Partial Friend NotInheritable Class clsDbhTag
                     "FROM [hTag]"
 
             ' Add any parameters used as part of the WHERE() clause.
-            For Each spParameter_ In aspParams
-                If spParameter_.ParameterName.StartsWith("@") = False Then
+            For Each spParameter In aspParams
+                If spParameter.ParameterName.StartsWith("@") = False Then
                     Throw New ApplicationException("Parameter name missing leading '@'. Parameter: " _
-                                                   & spParameter_.ParameterName)
+                                                   & spParameter.ParameterName)
                 End If
                 ' A Nothing or DBNull value is not a String, so it gets "=" and, under the default
                 ' ANSI_NULLS, matches no rows.
-                If TypeOf spParameter_.Value Is String Then
+                If TypeOf spParameter.Value Is String Then
                     ' Wildcards must be in the value itself. "AB%" matches values starting with
                     ' AB, while "AB" alone matches only AB.
-                    lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] LIKE " & spParameter_.ParameterName)
+                    lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] LIKE " & spParameter.ParameterName)
                 Else
-                    lstWhere_.Add("[" & spParameter_.ParameterName.Trim("@"c) & "] = " & spParameter_.ParameterName)
+                    lstWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
                 End If
             Next
             ' Append the WHERE to the SQL Statement
-            If lstWhere_.Count > 0 Then
-                sSQL_ &= " WHERE " & Join(lstWhere_.ToArray, " AND ")
+            If lstWhere.Count > 0 Then
+                sSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
             End If
 
             ' retrieve the records.
@@ -853,34 +853,34 @@ Partial Friend NotInheritable Class clsDbhTag
             '  garenteed safe way.  This should help avoid connection timeouts.
             '  For more information see:
             '  "Using <object> As New <type>(...)".
-            Using scmCommand_ As New SqlClient.SqlCommand(sSQL_, scConnection)
+            Using scmCommand As New SqlClient.SqlCommand(sSQL, scConnection)
                 ' The parameters supply the values for the placeholders, so their names must match
                 ' those placed in the WHERE clause.
-                scmCommand_.Parameters.AddRange(aspParams)
-                Using sdaDataAdapter_ As New SqlClient.SqlDataAdapter(scmCommand_)
-                    dsData_ = New clsDshTag
+                scmCommand.Parameters.AddRange(aspParams)
+                Using sdaDataAdapter As New SqlClient.SqlDataAdapter(scmCommand)
+                    dsData = New clsDshTag
                     ' The results load into the "hTag" table of a new clsDshTag, so an empty match
                     ' gives an empty table, not Nothing.
-                    sdaDataAdapter_.Fill(dsData_, "hTag")
+                    sdaDataAdapter.Fill(dsData, "hTag")
                 End Using
             End Using
 
-        Catch excError_ As System.Threading.ThreadAbortException
+        Catch excError As System.Threading.ThreadAbortException
             ' Typically caused when the OS shuts down, like on Reboot.
             Throw
 
-        Catch excError_ As Exception
+        Catch excError As Exception
             ' Handle exception
             ' This exception will contain a SqlException in the chain
             '  of inner exceptions.
             Throw New ApplicationException("clsDbhTag.GetDataSet: " & _
                                            "Error retrieving data from table ""hTag"": " & _
-                                            excError_.Message, _
-                                            excError_)
+                                            excError.Message, _
+                                            excError)
 
         End Try
 
-        Return dsData_
+        Return dsData
     End Function
 
 #End Region

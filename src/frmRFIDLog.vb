@@ -42,7 +42,7 @@ Public Class frmRFIDLog
     ''' </summary>
     Private Sub tmrCheck_Tick(sender As Object, e As EventArgs) Handles tmrCheck.Tick
 
-        lblLastCheck.Text = g_AppSettings.LastRFIDRecordCheck
+        lblLastCheck.Text = g_appSettings.LastRFIDRecordCheck
         lblToday.Text = DateTime.Now.ToString("dd/MM/yyyy")
 
     End Sub

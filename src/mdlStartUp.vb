@@ -24,7 +24,7 @@ Module mdlStartUp
             Return
         End Try
     End Sub
-    Private Sub ConfigurationSetttings()
+    Private Sub ConfigurationSettings()
         g_strConnectionString = g_appSettings.SQLConnectionString
         g_intSiteID = g_appSettings.SiteID
         g_strSiteName = g_appSettings.SiteName
@@ -49,8 +49,8 @@ Module mdlStartUp
     Private Sub m_dbMenu_Click(sender As System.Object, e As System.EventArgs) Handles m_dbMenu.Click
         Using frm As New frmAdminPass
             If frm.ShowDialog() = DialogResult.OK Then
-                Using frmSetting As New frmDatabaseConnection
-                    frmSetting.ShowDialog()
+                Using frmConnection As New frmDatabaseConnection
+                    frmConnection.ShowDialog()
                 End Using
             End If
         End Using
@@ -58,12 +58,12 @@ Module mdlStartUp
     Private Sub m_siteMenu_Click(sender As System.Object, e As System.EventArgs) Handles m_siteMenu.Click
         Using frm As New frmAdminPass
             If frm.ShowDialog() = DialogResult.OK Then
-                Dim frmSetting As New frmSiteList
-                If frmSetting.ShowDialog() = DialogResult.OK Then
+                Dim frmSites As New frmSiteList
+                If frmSites.ShowDialog() = DialogResult.OK Then
                     ' Only the stored settings change here. g_intSiteID, which the timer uses,
                     ' keeps its old value until restart.
-                    g_appSettings.SiteID = frmSetting.SelectedSiteID
-                    g_appSettings.SiteName = frmSetting.SelectedSiteName
+                    g_appSettings.SiteID = frmSites.SelectedSiteID
+                    g_appSettings.SiteName = frmSites.SelectedSiteName
                     g_appSettings.SaveSettings()
                     Using rs As New frmRestartScreen
                         rs.ShowDialog()
@@ -78,7 +78,7 @@ Module mdlStartUp
     <STAThread()>
     Public Sub Main()
         KillProcess()
-        ConfigurationSetttings()
+        ConfigurationSettings()
         Do
             If clsMethods.ConnectToDatabase(g_strConnectionString) = True Then
                 ' A site ID of zero or less means no site has been chosen.
